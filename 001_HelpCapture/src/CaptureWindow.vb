@@ -9,9 +9,9 @@ Imports System.Runtime.InteropServices
 Public Module ScreenshotHelper
     Const cNameModule As String = "ScreenshotHelper"
 
-    Public Function CaptureScreen() As Image
+    Public Function CaptureScreen() As Drawing.Image
         Dim hWnd As IntPtr
-        Dim ret As Image
+        Dim ret As Drawing.Image
         Dim iHwnd As Integer
 
         hWnd = User32.GetDesktopWindow
@@ -25,7 +25,7 @@ Public Module ScreenshotHelper
         Return ret
     End Function
 
-    Public Function CaptureWindowByHwnd(ByRef hWnd As Integer, Optional ByRef Client As Boolean = False) As Image
+    Public Function CaptureWindowByHwnd(ByRef hWnd As Integer, Optional ByRef Client As Boolean = False) As Drawing.Image
         Dim r As Rectangle
 
         If Client Then
@@ -39,8 +39,8 @@ Public Module ScreenshotHelper
         Return CaptureWindow(hWnd, Client, 0, 0, r.Width, r.Height)
     End Function
 
-    Public Function CaptureArea(ByRef hWnd As Integer, ByRef Left As Integer, ByRef Top As Integer, ByRef Width As Integer, ByRef Height As Integer) As Image
-        Dim ret As Image
+    Public Function CaptureArea(ByRef hWnd As Integer, ByRef Left As Integer, ByRef Top As Integer, ByRef Width As Integer, ByRef Height As Integer) As Drawing.Image
+        Dim ret As Drawing.Image
 
         ' Client is True here, so Left and Top count from the client area's origin, not from the
         ' window frame.
@@ -58,7 +58,7 @@ Public Module ScreenshotHelper
         Return ret
     End Function
 
-    Public Function CaptureActiveWindow(Optional ByRef Client As Boolean = False) As Image
+    Public Function CaptureActiveWindow(Optional ByRef Client As Boolean = False) As Drawing.Image
         Dim hWnd As IntPtr
         Dim r As Rectangle
         Dim iHwnd As Integer
@@ -70,14 +70,14 @@ Public Module ScreenshotHelper
         Return CaptureWindow(iHwnd, Client, 0, 0, r.Width, r.Height)
     End Function
 
-    Public Function CaptureWindow(ByVal hWndSrc As Integer, ByVal Client As Boolean, ByVal LeftSrc As Integer, ByVal TopSrc As Integer, ByVal WidthSrc As Integer, ByVal HeightSrc As Integer) As Image
+    Public Function CaptureWindow(ByVal hWndSrc As Integer, ByVal Client As Boolean, ByVal LeftSrc As Integer, ByVal TopSrc As Integer, ByVal WidthSrc As Integer, ByVal HeightSrc As Integer) As Drawing.Image
         Dim hWnd As IntPtr
         hWnd = New System.IntPtr(hWndSrc)
 
         Return CaptureWindow(hWnd, Client, LeftSrc, TopSrc, WidthSrc, HeightSrc)
     End Function
 
-    Public Function CaptureWindow(ByVal hWndSrc As IntPtr, ByVal Client As Boolean, ByVal LeftSrc As Integer, ByVal TopSrc As Integer, ByVal WidthSrc As Integer, ByVal HeightSrc As Integer, Optional ByVal CaptureCursor As Boolean = False) As Image
+    Public Function CaptureWindow(ByVal hWndSrc As IntPtr, ByVal Client As Boolean, ByVal LeftSrc As Integer, ByVal TopSrc As Integer, ByVal WidthSrc As Integer, ByVal HeightSrc As Integer, Optional ByVal CaptureCursor As Boolean = False) As Drawing.Image
         Dim hDCSrc As IntPtr
         Dim hDCMemory As IntPtr
         Dim hBmp As IntPtr
@@ -222,7 +222,7 @@ Public Module ScreenshotHelper
 
         ' hBmp was selected back out of the memory DC before DeleteDC, so it is no longer attached
         ' to a DC when it is turned into a Bitmap. FromHbitmap makes a GDI+ copy of it.
-        Bmp = Image.FromHbitmap(hBmp)
+        Bmp = Drawing.Image.FromHbitmap(hBmp)
 
         If CaptureCursor Then
             Dim b As Bitmap
@@ -316,7 +316,7 @@ Public Module ScreenshotHelper
         Return result
 
     End Function
-    Public Function GetScreenshot(ByVal area As Rectangle, ByVal captureCursor As Boolean) As Image
+    Public Function GetScreenshot(ByVal area As Rectangle, ByVal captureCursor As Boolean) As Drawing.Image
         Dim screenshot As Bitmap = Nothing
 
         Try
@@ -358,7 +358,7 @@ Public Module ScreenshotHelper
         Return screenshot
     End Function
 
-    Public Function GetScreenshot(ByVal hWndSrc As Integer, ByVal area As Rectangle, ByVal captureCursor As Boolean) As Image
+    Public Function GetScreenshot(ByVal hWndSrc As Integer, ByVal area As Rectangle, ByVal captureCursor As Boolean) As Drawing.Image
 
         If hWndSrc <> 0 Then
             Dim hWnd As IntPtr

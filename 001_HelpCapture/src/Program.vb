@@ -5,9 +5,9 @@ Module Program
     Sub Main()
         ' SetProcessDPIAware exists only on Windows 6.0 and later.
         If Environment.OSVersion.Version.Major >= 6 Then SetProcessDPIAware()
-        Application.EnableVisualStyles()
-        Application.SetCompatibleTextRenderingDefault(False)
-        Application.Run(New frmScreenCapture())
+        System.Windows.Forms.Application.EnableVisualStyles()
+        System.Windows.Forms.Application.SetCompatibleTextRenderingDefault(False)
+        System.Windows.Forms.Application.Run(New frmScreenCapture())
     End Sub
 
 End Module
