@@ -610,7 +610,7 @@ fim:
         With AccObject
             .AccessibleObjectId = AccessibleObjectId
             If Not Me.AccessibleObject Is Nothing Then
-                .d = Me.AccessibleObject
+                .IAccessibleObject = Me.AccessibleObject
             End If
             .WindowHandle = WindowHandle
             .SourceRectangle = Rectangle
@@ -873,7 +873,7 @@ fim:
             Try
                 .AccessibleObjectId = AccessibleObjectId
                 If Not Me.AccessibleObject Is Nothing Then
-                    .d = Me.AccessibleObject
+                    .IAccessibleObject = Me.AccessibleObject
                 End If
                 .WindowHandle = WindowHandle
                 .SourceRectangle = Rectangle

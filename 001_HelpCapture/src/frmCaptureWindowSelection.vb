@@ -118,16 +118,18 @@ Friend Class frmCaptureWindowSelection
 
     End Sub
 
-    Private Sub CaptureWindow(ByVal Hwnd As IntPtr)
+    Friend Sub CaptureWindow(ByVal Hwnd As IntPtr, ByVal ParentCapture As Capture)
         With (New Screenshot())
+            .ParentCapture = ParentCapture
             .CaptureType = Screenshot.hcctCaptureType.hcctCaptureWindow
             .WindowHandle = Hwnd
             .Capture()
         End With
     End Sub
 
-    Private Sub CaptureAccessible()
+    Friend Sub CaptureAccessible(ByVal ParentCapture As Capture)
         With (New Screenshot())
+            .ParentCapture = ParentCapture
             .CaptureType = Screenshot.hcctCaptureType.hcctCaptureAccessible
             .WindowHandle = Me.Window
             .CursorPosX = mPt.X
@@ -135,12 +137,12 @@ Friend Class frmCaptureWindowSelection
             ' mobjAccessible must be set here. It is Nothing after an edge hover.
             .Rectangle = mobjAccessible.Rectangle
             Select Case mobjAccessible.Role
-                ' Role is compared as the enum name string. Other roles leave AccessibleObjectId
-                ' unset.
-                Case oleacc.ROLE_SYSTEM_WINDOW.ToString
-                    .AccessibleObjectId = AccessibleObjectIDFromOLE.OBJID_WINDOW
-                Case oleacc.ROLE_SYSTEM_CLIENT.ToString
-                    .AccessibleObjectId = AccessibleObjectIDFromOLE.OBJID_CLIENT
+                ' Role holds the role number as text, so it is compared with the constant's digits.
+                ' Other roles leave AccessibleObjectId unset.
+                Case oleacc.ROLE_WINDOW.ToString
+                    .AccessibleObjectId = oleacc.OBJID_WINDOW
+                Case oleacc.ROLE_CLIENT.ToString
+                    .AccessibleObjectId = oleacc.OBJID_CLIENT
             End Select
 
             .Capture()

@@ -17,13 +17,22 @@ Partial Public Class frmOptions
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOk.Click
         Dim success As Boolean
         success = SaveOptions()
-        Me.DialogResult = Windows.Forms.DialogResult.OK
-        ' Close is called only when SaveOptions reports success.
+        ' DialogResult closes a modal form, so it is set, and Close called, only when SaveOptions
+        ' reports success.
+        If success Then Me.DialogResult = Windows.Forms.DialogResult.OK
         If success Then Me.Close()
     End Sub
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
         Me.DialogResult = Windows.Forms.DialogResult.Cancel
         Me.Close()
+    End Sub
+    Private Sub frmOptions_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+        ' The bindings write every edit straight into the cached options; unless OK saved them,
+        ' the cache is dropped so the next read reloads the saved files.
+        If Me.DialogResult <> Windows.Forms.DialogResult.OK Then
+            AppSettings.Options = Nothing
+            AppSettings.ProjectOptions = Nothing
+        End If
     End Sub
     Private Sub frmOptions_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim iH As Integer
@@ -175,10 +184,10 @@ Partial Public Class frmOptions
         TabControl1.SelectTab(tpAbout)
     End Sub
 
-    Private Sub LinkLabelWebsite_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub LinkLabelWebsite_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LinkLabelWebsite.Click
         System.Diagnostics.Process.Start(LinkLabelWebsite.Text)
     End Sub
-    Private Sub LinkLabelLicense_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub LinkLabelLicense_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LinkLabelLicense.Click
         System.Diagnostics.Process.Start(LinkLabelLicense.Text)
     End Sub
 
@@ -214,6 +223,7 @@ Partial Public Class frmOptions
         ' 5. AppSettings.ProjectOptions.StoringConfig.ImageFormat
         ' 6. AppSettings.ProjectOptions.StoringConfig.DefaultFileName
         ' 7. AppSettings.ProjectOptions.StoringConfig.AutomaticNameEnabled
+        ' 8. AppSettings.ProjectOptions.StoringConfig.TextFolder
 
         LoadProjectOptions()
         GetLicenseInfo()
@@ -263,6 +273,8 @@ Partial Public Class frmOptions
         cboDefaultFileName.DataBindings.Add("Text", mySource, "DefaultFileName", True, DataSourceUpdateMode.OnPropertyChanged)
         chkAutomaticName.DataBindings.Clear()
         chkAutomaticName.DataBindings.Add("Checked", mySource, "AutomaticNameEnabled", True, DataSourceUpdateMode.OnPropertyChanged)
+        txtDirToSaveTexts.DataBindings.Clear()
+        txtDirToSaveTexts.DataBindings.Add("Text", mySource, "TextFolder", True, DataSourceUpdateMode.OnPropertyChanged)
 
         ' set window title
         Me.Text = "Options " & Path.GetFileNameWithoutExtension(AppSettings.ProjectOptionsFile)

@@ -85,8 +85,9 @@ Partial Public Class frmOptions
         If mfFormIsLoaded Then
             cmdOk.Enabled = True
             mfDirty = True
-            mfExtraTextsDirty = ExtraTextsChanged
-            mfLicenseInfoDirty = LicenseInfoChanged
+            ' A flag once raised stays raised until SaveOptions has written its part.
+            mfExtraTextsDirty = mfExtraTextsDirty Or ExtraTextsChanged
+            mfLicenseInfoDirty = mfLicenseInfoDirty Or LicenseInfoChanged
         End If
     End Sub
 

@@ -125,8 +125,13 @@ Friend Class frmScreenCapture
 
         Me.Icon = My.Resources.icoCamera16
 
-        ' RegHotkeys also replaces the designer's menu shortcut keys with whatever the hotkey
-        ' fields hold at this point.
+        ' The hotkeys are read from the options first; RegHotkeys also replaces the designer's
+        ' menu shortcut keys with them.
+        Dim lOptions As ConfigManager.Options = ConfigManager.Options.Open(AppSettings.OptionsFile)
+        GetHotkey(lOptions, HotkeyKind.hchkCaptureImage, mHotkeyCaptureImage, mHotkeyModifiersCaptureImage)
+        GetHotkey(lOptions, HotkeyKind.hchkDragDropCapturedItems, mHotkeyDragDropCapturedItems, mHotkeyModifiersDragDropCapturedItems)
+        GetHotkey(lOptions, HotkeyKind.hchkGenerateDocument, mHotkeyGenerateDocument, mHotkeyModifiersGenerateDocument)
+        GetHotkey(lOptions, HotkeyKind.hchkImageToClipboard, mHotkeyImageToClipboard, mHotkeyModifiersImageToClipboard)
         RegHotkeys()
         AddIconToTray()
 
@@ -331,9 +336,10 @@ Friend Class frmScreenCapture
     Private Sub ShowMenu()
         Dim ni As System.Type = GetType(System.Windows.Forms.NotifyIcon)
         Dim minfo As System.Reflection.MethodInfo
-        ' Get MethodInfo for ShowContextMenu and invoke this method.
+        ' Get MethodInfo for ShowContextMenu and invoke this method. Mono's NotifyIcon has none;
+        ' it shows the menu on a right click by itself.
         minfo = ni.GetMethod("ShowContextMenu", BindingFlags.Instance Or BindingFlags.NonPublic)
-        minfo.Invoke(NotifyIcon1, Nothing)
+        If minfo IsNot Nothing Then minfo.Invoke(NotifyIcon1, Nothing)
     End Sub
 
     Private Sub mnuAnimatedGif_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAnimatedGif.Click

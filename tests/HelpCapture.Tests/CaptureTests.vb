@@ -1,0 +1,125 @@
+Imports System.Reflection
+Imports HelpCapture.Application
+
+''' <summary>
+''' Capture and the Screenshot it hands the choice to: the picture of a shown form, its resizing,
+''' saving and naming (the part of Screenshot.Capture behind the licence check), the names built
+''' by Image and Text, and Capture.Execute ending at the licence message or quietly on Cancel.
+''' </summary>
+Public Class CaptureTests
+
+    ''' <summary>Calls a private member of a Screenshot.</summary>
+    Private Shared Function CallPrivate(shot As Screenshot, name As String, ParamArray args() As Object) As Object
+        Return GetType(Screenshot).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(shot, args)
+    End Function
+
+    Private Shared Function NewFolder() As String
+        Dim folder As String = Path.Combine(TestEnvironment.TempHome, Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        Return folder
+    End Function
+
+    ''' <summary>Lets the forms draw themselves for the given time.</summary>
+    Private Shared Sub Pump(milliseconds As Integer)
+        Dim until As Date = Now.AddMilliseconds(milliseconds)
+        Do While Now < until
+            System.Windows.Forms.Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+    End Sub
+
+    Private Shared Function ShowTargetForm(color As Color) As Form
+        Dim frm As New Form With {.Text = "Capture Target", .FormBorderStyle = FormBorderStyle.None, .BackColor = color,
+                                  .StartPosition = FormStartPosition.Manual, .ShowInTaskbar = False}
+        frm.SetDesktopBounds(500, 300, 200, 120)
+        frm.Show()
+        Pump(500)
+        Return frm
+    End Function
+
+    <Fact>
+    Public Sub PictureOfShownForm_IsResizedAndSavedInSaveFormatWhateverTheExtension()
+        TestEnvironment.ResetSettings()
+        AppSettings.CaptureAction_Session = AppSettings.CaptureActionKind.hccakCaptureImage
+        AppSettings.AutomaticNameEnabled = False
+        Dim fileName As String = Path.Combine(NewFolder(), "shot.png")
+
+        Using frm As Form = ShowTargetForm(Color.Lime)
+            Dim lCapture As New Capture
+            lCapture.Image.FullName = fileName
+            lCapture.Image.SaveFormat = stcsiSaveImageFormat.stcsiBitmap
+            lCapture.Image.Resize = 50
+            Dim shot As New Screenshot With {.ParentCapture = lCapture, .Rectangle = frm.DesktopBounds,
+                                             .CaptureType = Screenshot.hcctCaptureType.hcctCaptureRectangle}
+            shot.CaptureImage()
+            Assert.Equal(50, CallPrivate(shot, "ResizeImage"))
+            Assert.True(shot.SaveImage())
+        End Using
+
+        Dim bytes() As Byte = File.ReadAllBytes(fileName)
+        Assert.Equal("BM", System.Text.Encoding.ASCII.GetString(bytes, 0, 2))
+        Using bmp As New Bitmap(fileName)
+            Assert.Equal(New Size(100, 60), bmp.Size)
+            Dim pixel As Color = bmp.GetPixel(50, 30)
+            Assert.True(pixel.G > 200 AndAlso pixel.R < 60 AndAlso pixel.B < 60, pixel.ToString)
+        End Using
+    End Sub
+
+    <Theory>
+    <InlineData(100, 100, 0, 100, 50, 25)>
+    <InlineData(50, 0, 40, 80, 40, 20)>
+    <InlineData(100, 120, 150, 120, 60, 30)>
+    Public Sub ResizeImage_CapsHeightThenWidthKeepingTheAspect(resize As Integer, maxWidth As Integer, maxHeight As Integer,
+                                                               width As Integer, height As Integer, percent As Integer)
+        TestEnvironment.ResetSettings()
+        Dim lCapture As New Capture
+        lCapture.Image.Resize = resize
+        lCapture.Image.MaximumWidth = maxWidth
+        lCapture.Image.MaximumHeight = maxHeight
+        Dim shot As New Screenshot With {.ParentCapture = lCapture}
+        GetType(Screenshot).GetField("mobjImage", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(shot, New Bitmap(400, 200))
+
+        Assert.Equal(percent, CallPrivate(shot, "ResizeImage"))
+        Assert.Equal(New Size(width, height), shot.image.Size)
+    End Sub
+
+    <Fact>
+    Public Sub AutomaticNames_TakeNextFreeIndexAndReplaceTheFirstSubstitution()
+        TestEnvironment.ResetSettings()
+        Dim folder As String = NewFolder()
+        Dim name As String = Path.Combine(folder, "shot.png")
+        Dim shot As New Screenshot With {.ParentCapture = New Capture}
+
+        AppSettings.AutomaticNameEnabled = True
+        Assert.Equal(name, CallPrivate(shot, "AddIndex", name))
+        File.WriteAllText(name, "")
+        Assert.Equal(Path.Combine(folder, "shot1.png"), CallPrivate(shot, "AddIndex", name))
+        File.WriteAllText(Path.Combine(folder, "shot3.png"), "")
+        File.WriteAllText(Path.Combine(folder, "shot12.bmp"), "")
+        Assert.Equal(Path.Combine(folder, "shot13.png"), CallPrivate(shot, "AddIndex", name))
+        AppSettings.AutomaticNameEnabled = False
+        Assert.Equal(name, CallPrivate(shot, "AddIndex", name))
+
+        Assert.Equal("page_" & Format(Now, "yyyyMMdd") & "_[hhmmss]", CallPrivate(shot, "ReplaceSubst", "page_[YYYYMMDD]_[hhmmss]"))
+        GetType(Screenshot).GetField("mTopObjectName", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(shot, "My Window *?/1")
+        Assert.Equal("My_Window_1", CallPrivate(shot, "ReplaceSubst", "[Top Object Name]"))
+    End Sub
+
+    <Fact>
+    Public Sub ImageAndTextFullName_AreRootFolderSubfolderDefaultNameAndExtension()
+        TestEnvironment.ResetSettings()
+        Dim root As String = NewFolder()
+        AppSettings.Options.GeneralConfig.RootFolder = root
+        AppSettings.AutomaticNameEnabled = True
+        AppSettings.DefaultFileName = "page"
+        AppSettings.ImageFolder = "Images"
+        AppSettings.ImageFormat = stcsiSaveImageFormat.stcsiJpeg
+        AppSettings.TextFolder = "Docs"
+
+        Dim lCapture As New Capture
+        Assert.Equal(Path.Combine(root, "Images", "page.jpg"), lCapture.Image.FullName)
+        Assert.True(Directory.Exists(Path.Combine(root, "Images")))
+        Assert.Equal(Path.Combine(root, "Docs", "page.htm"), lCapture.Text.FullName)
+    End Sub
+
+End Class

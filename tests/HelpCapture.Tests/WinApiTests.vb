@@ -1,0 +1,109 @@
+Imports System.Reflection
+Imports System.Xml
+
+''' <summary>
+''' The Windows API on this host (user32 and oleacc declarations redirected to stubs/WinApi): the
+''' accessible object found by point or by window handle, the tree XML written for it, the window
+''' details, and the window selection built on them.
+''' </summary>
+Public Class WinApiTests
+
+    Private Shared Sub Pump(milliseconds As Integer)
+        Dim until As Date = Now.AddMilliseconds(milliseconds)
+        Do While Now < until
+            System.Windows.Forms.Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+    End Sub
+
+    ''' <summary>A form holding one button, placed clear of the selection form.</summary>
+    Private Shared Function ShowTarget() As Form
+        Dim frm As New Form With {.Text = "WinApi Target", .StartPosition = FormStartPosition.Manual, .ShowInTaskbar = False}
+        frm.SetDesktopBounds(40, 60, 320, 220)
+        frm.Controls.Add(New Button With {.Text = "Press Me", .Location = New Point(20, 20), .Size = New Size(100, 30)})
+        frm.Show()
+        Pump(300)
+        Return frm
+    End Function
+
+    <Fact>
+    Public Sub AccessibleObjectByPoint_DescribesWhatLiesThere_AndWritesItsTree()
+        Using frm As Form = ShowTarget()
+            Dim btn As Control = frm.Controls(0)
+            Dim rcButton As Rectangle = btn.RectangleToScreen(btn.ClientRectangle)
+            Dim ao As New AccessibleObject
+            Assert.True(ao.Initialize(Nothing, 0, rcButton.X + 5, rcButton.Y + 5, True, False))
+            Assert.Equal("Press Me", ao.Name)
+            Assert.Equal("push button", ao.RoleString)
+            Assert.Equal(rcButton, ao.Rectangle)
+
+            Dim stream As New MemoryStream
+            Dim writer As New XmlTextWriter(stream, System.Text.Encoding.UTF8)
+            writer.WriteStartElement("Capture")
+            Dim ptClient As Point = frm.PointToScreen(New Point(200, 150))
+            Assert.True(New AccessibleObject().Initialize(writer, 0, ptClient.X, ptClient.Y, False, True))
+            writer.WriteEndElement()
+            writer.Flush()
+            stream.Position = 0
+            Dim doc As New XmlDocument
+            doc.Load(stream)
+
+            Dim top As XmlElement = CType(doc.SelectSingleNode("/Capture/AO"), XmlElement)
+            Assert.Equal("WinApi Target", top.GetAttribute("Name"))
+            Assert.Equal("client", top.GetAttribute("RoleText"))
+            Dim buttonWindow As XmlElement = CType(top.SelectSingleNode("AO[@RoleText='window']"), XmlElement)
+            Assert.Equal("Press Me", buttonWindow.SelectSingleNode("AO[@RoleText='push button']/@Name").Value)
+            Assert.Equal("WindowsForms10.Button", buttonWindow.SelectSingleNode("Window/@ClassName").Value)
+            Assert.Equal(CStr(rcButton.Width), buttonWindow.GetAttribute("Width"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AccessibleObjectByHandle_IsTheWindow_AsWindowDescribesIt()
+        Using frm As Form = ShowTarget()
+            Dim ao As New AccessibleObject
+            Assert.True(ao.Initialize(Nothing, frm.Handle.ToInt32, 0, 0, True, False))
+            Assert.Equal("WinApi Target", ao.Name)
+            Assert.Equal("window", ao.RoleString)
+            Assert.Equal(frm.Location, ao.Rectangle.Location)
+
+            Using wnd As New Window(frm.Handle)
+                Assert.Equal("WinApi Target", wnd.Caption)
+                Assert.Equal(ao.Rectangle, wnd.Rectangle)
+                Assert.Equal(frm.Controls(0).Handle, Assert.Single(wnd.ChildWindows).Handle)
+            End Using
+            ' A child window's generic class is passed over for its top-level window's.
+            Assert.Equal(".NET Windows Forms", WindowClassGuesser.guess(frm.Controls(0).Handle, True))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SelectionForm_TakesTheWindowNearItsEdge_AndTheObjectInside()
+        Using frm As Form = ShowTarget()
+            Dim sel As New frmCaptureWindowSelection With {.StartPosition = FormStartPosition.Manual, .Location = New Point(800, 600)}
+            Dim tick As MethodInfo = GetType(frmCaptureWindowSelection).GetMethod("tmMouseTracking_Tick", BindingFlags.NonPublic Or BindingFlags.Instance)
+            sel.Show()
+            Pump(200)
+            Try
+                Dim rcWindow As Rectangle = User32.GetWindowRectangle(frm.Handle)
+                Cursor.Position = New Point(rcWindow.Left + 2, rcWindow.Top + 100)
+                tick.Invoke(sel, {Nothing, EventArgs.Empty})
+                Assert.Equal("window", sel.txtRole.Text)
+                Assert.Equal(CStr(frm.Handle.ToInt32), sel.txtHandle.Text)
+                Assert.Equal("WinApi Target", sel.txtCaption.Text)
+                Assert.Null(sel.AccessibleObject)
+
+                Dim btn As Control = frm.Controls(0)
+                Cursor.Position = btn.PointToScreen(New Point(10, 10))
+                tick.Invoke(sel, {Nothing, EventArgs.Empty})
+                Assert.Equal("push button", sel.txtRole.Text)
+                Assert.Equal("Press Me", sel.txtName.Text)
+                Assert.Equal("WindowsForms10.Button", sel.txtClass.Text)
+                Assert.Equal(btn.RectangleToScreen(btn.ClientRectangle), sel.AccessibleObject.Rectangle)
+            Finally
+                sel.Close()
+            End Try
+        End Using
+    End Sub
+
+End Class
