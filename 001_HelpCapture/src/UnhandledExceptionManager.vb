@@ -110,7 +110,7 @@ Namespace Global.ExceptionManager
                 .TopMost = True
                 .StartPosition = FormStartPosition.CenterScreen
                 .ClientSize = New Size(500, 326)
-                .Controls.AddRange(New Control() {lblMessage, txtReport, btnSend, btnClose})
+                .Controls.AddRange(New Control() {btnSend, btnClose, lblMessage, txtReport})
                 .AcceptButton = btnSend
                 .CancelButton = btnClose
             End With

@@ -935,10 +935,10 @@ Partial Class frmOptions
         Me.TableLayoutPanel2.Location = New System.Drawing.Point(8, 8)
         Me.TableLayoutPanel2.Name = "TableLayoutPanel2"
         Me.TableLayoutPanel2.RowCount = 3
-        Me.TableLayoutPanel2.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 28.0!))
-        Me.TableLayoutPanel2.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 28.0!))
-        Me.TableLayoutPanel2.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Absolute, 28.0!))
-        Me.TableLayoutPanel2.Size = New System.Drawing.Size(476, 84)
+        Me.TableLayoutPanel2.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 33.3!))
+        Me.TableLayoutPanel2.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 33.3!))
+        Me.TableLayoutPanel2.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 33.3!))
+        Me.TableLayoutPanel2.Size = New System.Drawing.Size(476, 90)
         Me.TableLayoutPanel2.TabIndex = 0
         '
         'LabelProductName
@@ -964,7 +964,6 @@ Partial Class frmOptions
         Me.LinkLabelWebsite.TabIndex = 2
         Me.LinkLabelWebsite.TabStop = True
         Me.LinkLabelWebsite.Text = "Website"
-        Me.LinkLabelWebsite.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
         'cmdSelect
         '

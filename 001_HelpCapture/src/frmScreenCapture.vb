@@ -285,6 +285,9 @@ Friend Class frmScreenCapture
     End Sub
 
     Public Sub mnuExit_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuExit.Click
+        ' The tray icon goes first: Mono's NotifyIcon otherwise tries to remove it once the display
+        ' is gone, and the program ends with an error.
+        NotifyIcon1.Visible = False
         Me.Close()
     End Sub
 
@@ -303,14 +306,17 @@ Friend Class frmScreenCapture
         If mBusy Then Exit Sub
         Busy(True)
 
-        Select Case KindOfCapture
-            Case kocKindOfCapture.kocRectangle
-                CaptureRectangle()
-            Case kocKindOfCapture.kocWindow
-                CaptureSelectedWindow()
-        End Select
-
-        Busy(False)
+        ' Finally gives the tray its menu back also when the capture ends in the error report.
+        Try
+            Select Case KindOfCapture
+                Case kocKindOfCapture.kocRectangle
+                    CaptureRectangle()
+                Case kocKindOfCapture.kocWindow
+                    CaptureSelectedWindow()
+            End Select
+        Finally
+            Busy(False)
+        End Try
     End Sub
     Private Sub CaptureRectangle()
         Dim lCapture As New Capture

@@ -31,9 +31,15 @@ Friend Class frmWindowSelectionBorder2
         Next
     End Sub
 
-    Private Sub frmWindowSelectionBorder2_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    ''' <summary>
+    ''' Closes the outline with its edges. The form is enabled first: Mono ignores Close on a
+    ''' disabled form.
+    ''' </summary>
+    Public Shadows Sub Close()
+        Enabled = True
+        MyBase.Close()
         For Each frmEdge As BorderEdge In mfrmEdges
-            frmEdge.Close()
+            frmEdge.Dispose()
         Next
     End Sub
 

@@ -172,7 +172,7 @@ namespace WinApi
         /// </summary>
         static bool IsForeignClient(IntPtr w)
         {
-            if (ControlOf(w) != null || w == Desktop) return false;
+            if (w == Desktop || ControlOf(HandleOf(w)) != null) return false;
             return Text(w).Length > 0 || ClassName(w).Length > 0;
         }
 
@@ -192,9 +192,8 @@ namespace WinApi
 
         /// <summary>
         /// The deepest shown window containing the screen point (another program's window counts as
-        /// one), the desktop if no other does. As on
-        /// Windows, disabled windows are passed over and a control's Region, where set, bounds the
-        /// part of it that counts.
+        /// one), the desktop if no other does. As on Windows, disabled windows are passed over and
+        /// a control's Region, where set, bounds the part of it that counts.
         /// </summary>
         public static IntPtr FromPoint(Point pt)
         {

@@ -1,3 +1,4 @@
+Imports System.Linq
 Imports System.Reflection
 Imports HelpCapture.Application
 
@@ -28,14 +29,90 @@ Public Class CaptureTests
         Loop
     End Sub
 
-    Private Shared Function ShowTargetForm(color As Color) As Form
+    Private Shared Function ShowTargetForm(color As Color, bounds As Rectangle) As Form
         Dim frm As New Form With {.Text = "Capture Target", .FormBorderStyle = FormBorderStyle.None, .BackColor = color,
                                   .StartPosition = FormStartPosition.Manual, .ShowInTaskbar = False}
-        frm.SetDesktopBounds(500, 300, 200, 120)
+        frm.SetDesktopBounds(bounds.X, bounds.Y, bounds.Width, bounds.Height)
         frm.Show()
         Pump(500)
         Return frm
     End Function
+
+    ''' <summary>
+    ''' Runs Capture.Execute while a timer plays the user: each form that shows up is handed to
+    ''' act once it is visible. What was seen is returned in order; Mono's message box is
+    ''' recorded with its text and closed.
+    ''' </summary>
+    Private Shared Function ExecuteAsUser(lCapture As Capture, act As Action(Of Form, List(Of String))) As List(Of String)
+        Dim seen As New List(Of String)
+        Using timer As New System.Windows.Forms.Timer With {.Interval = 150}
+            AddHandler timer.Tick,
+                Sub()
+                    For Each frm As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form).ToList()
+                        If Not frm.Visible Then Continue For
+                        If frm.GetType().Name = "MessageBoxForm" Then
+                            seen.Add("message: " & CStr(frm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm)))
+                            frm.Close()
+                        Else
+                            act(frm, seen)
+                        End If
+                    Next
+                End Sub
+            timer.Start()
+            lCapture.Execute()
+        End Using
+        Return seen
+    End Function
+
+    <Fact>
+    Public Sub CaptureImage_ShowsHintThenSelection_AndEndsAtLicenceMessage()
+        TestEnvironment.ResetSettings()
+        AppSettings.CaptureAction_Session = AppSettings.CaptureActionKind.hccakCaptureImage
+        Dim seen As List(Of String)
+
+        Using target As Form = ShowTargetForm(Color.Lime, New Rectangle(40, 40, 200, 120))
+            seen = ExecuteAsUser(New Capture,
+                Sub(frm, log)
+                    If TypeOf frm Is frmInfo AndAlso Not log.Contains("hint") Then
+                        log.Add("hint")
+                        CType(frm, frmInfo).chkDoNotShow.Checked = True
+                        CType(frm, frmInfo).btnOK.PerformClick()
+                    ElseIf TypeOf frm Is frmCaptureWindowSelection Then
+                        Dim selection = CType(frm, frmCaptureWindowSelection)
+                        If Not log.Contains("selection") Then
+                            log.Add("selection")
+                            Cursor.Position = New Point(140, 100)
+                        ElseIf selection.Point = New Point(140, 100) AndAlso selection.AccessibleObject IsNot Nothing Then
+                            log.Add("hovered " & selection.txtCaption.Text & "/" & selection.txtName.Text & "/" & selection.txtClass.Text & "/" & selection.txtLocation.Text)
+                            selection.cmdCapture.PerformClick()
+                        End If
+                    End If
+                End Sub)
+        End Using
+
+        Assert.Equal(4, seen.Count)
+        Assert.Equal({"hint", "selection", "hovered Capture Target"}, seen.Take(3))
+        Assert.StartsWith("message: You don’t have a valid license - ", seen(3))
+        Assert.False(AppSettings.ShowInfoForCapture)
+        Assert.DoesNotContain(System.Windows.Forms.Application.OpenForms.Cast(Of Form), Function(frm) TypeOf frm Is frmWindowSelectionBorder2)
+    End Sub
+
+    <Fact>
+    Public Sub CancelledSelection_EndsQuietly_WithAlertsAsTheCaptureSetsThem()
+        TestEnvironment.ResetSettings()
+        AppSettings.ShowInfoForCapture = False
+        AppSettings.CaptureAction_Session = AppSettings.CaptureActionKind.hccakCaptureImage
+        Utils.DisplayAlerts = True
+
+        Dim seen As List(Of String) = ExecuteAsUser(New Capture With {.DisplayAlerts = False},
+            Sub(frm, log)
+                log.Add(frm.GetType().Name & " alerts " & Utils.DisplayAlerts)
+                If TypeOf frm Is frmCaptureWindowSelection Then CType(frm, frmCaptureWindowSelection).cmdCancel.PerformClick()
+            End Sub)
+
+        Assert.Equal({"frmCaptureWindowSelection alerts False"}, seen)
+        Assert.True(Utils.DisplayAlerts)
+    End Sub
 
     <Fact>
     Public Sub PictureOfShownForm_IsResizedAndSavedInSaveFormatWhateverTheExtension()
@@ -44,7 +121,7 @@ Public Class CaptureTests
         AppSettings.AutomaticNameEnabled = False
         Dim fileName As String = Path.Combine(NewFolder(), "shot.png")
 
-        Using frm As Form = ShowTargetForm(Color.Lime)
+        Using frm As Form = ShowTargetForm(Color.Lime, New Rectangle(500, 300, 200, 120))
             Dim lCapture As New Capture
             lCapture.Image.FullName = fileName
             lCapture.Image.SaveFormat = stcsiSaveImageFormat.stcsiBitmap

@@ -49,7 +49,8 @@ Public Class ErrorReportTests
 
         Assert.NotNull(strShown)
         Assert.Contains(AppSettings.AppTitle, strShown)
-        Assert.Contains("at HelpCapture.Utils.GenerateException", strShown)
+        Dim exGenerated As Exception = Record.Exception(Sub() Utils.GenerateException())
+        Assert.Contains(exGenerated.GetType().FullName & ": " & exGenerated.Message, strShown)
 
         Dim astrNew As String() = Directory.GetFiles(PickupFolder).Where(Function(f) Not astrBefore.Contains(f)).ToArray()
         Assert.Single(astrNew)

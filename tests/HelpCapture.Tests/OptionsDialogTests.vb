@@ -67,16 +67,15 @@ Public Class OptionsDialogTests
                       Assert.Equal(0, f.TabControl1.SelectedIndex)
                       Assert.False(f.cmdOk.Enabled, "nothing changed yet")
 
+                      ' As the user does: open the page, then edit it.
+                      f.tsbStoring.PerformClick()
                       f.txtDirToSaveImages.Text = "Shots"
-                      Console.WriteLine("DBG1 " & AppSettings.ProjectOptions.StoringConfig.ImageFolder & " " & AppSettings.Options.StoringConfig.ImageFolder & " " & (AppSettings.Options Is AppSettings.ProjectOptions).ToString)
                       f.cboImageFormat.Focus()
                       f.cboImageFormat.SelectedItem = "jpg"
                       f.chkAutomaticName.Checked = Not options.StoringConfig.AutomaticNameEnabled
                       ' Leaving the combo for the OK button validates it, as a click on OK does.
                       f.cmdOk.Focus()
-                      Console.WriteLine("DBG2 " & AppSettings.ProjectOptions.StoringConfig.ImageFolder & f.cmdOk.Enabled.ToString & f.cmdOk.CanSelect.ToString)
                       f.cmdOk.PerformClick()
-                      Console.WriteLine("DBG3 " & File.ReadAllText(AppSettings.OptionsFile))
                       Assert.False(f.Visible)
                   End Sub)
 
@@ -89,6 +88,7 @@ Public Class OptionsDialogTests
 
         ' Cancel leaves the file and the options the program uses as they were.
         RunDialog(Sub(f)
+                      f.tsbStoring.PerformClick()
                       f.txtDirToSaveImages.Text = "Elsewhere"
                       f.cmdCancel.PerformClick()
                   End Sub)
@@ -115,14 +115,16 @@ Public Class OptionsDialogTests
     <Fact>
     Public Sub InvalidLicence_KeepsDialogOpenAndOptionsUnsaved()
         TestEnvironment.ResetSettings()
-        Dim stayedOpen As Boolean
+        Dim closing, stayedOpen As Boolean
         RunDialog(Sub(f)
+                      AddHandler f.FormClosing, Sub() closing = True
                       f.txtLicensedTo.Text = "Somebody"
                       f.txtLicenseCode.Text = "ABCD-1234"
                       ' A later edit elsewhere must not drop the licence check.
+                      f.tsbStoring.PerformClick()
                       f.txtDirToSaveImages.Text = "Shots"
                       f.cmdOk.PerformClick()
-                      stayedOpen = f.Visible
+                      stayedOpen = Not closing
                   End Sub)
         Assert.True(stayedOpen)
         Assert.Contains(mMessages, Function(m) m.StartsWith("You don" & ChrW(&H2019) & "t have a valid license"))
