@@ -5,8 +5,6 @@
 ''' </summary>
 Public Class Capture
 
-    Private Const mcstrModuleName As String = "Capture"
-
     ' ***** Represents how the captured area is chosen
     Public Enum stccSelection
         stccWindow = 0

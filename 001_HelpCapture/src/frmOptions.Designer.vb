@@ -777,6 +777,8 @@ Partial Class frmOptions
         '
         'txtListItemEdit
         '
+        ' Cleared explicitly: Mono shows its own edit menu in a text box unless ContextMenu is set.
+        Me.txtListItemEdit.ContextMenu = Nothing
         Me.txtListItemEdit.ContextMenuStrip = Me.CaptureParametersMenuStrip
         Me.txtListItemEdit.Location = New System.Drawing.Point(35, 48)
         Me.txtListItemEdit.Name = "txtListItemEdit"

@@ -113,9 +113,10 @@ Friend Class frmScreenCapture
     Private Sub frmScreenCapture_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 
         ' Both data files must be in place before anything reads options; on failure the form
-        ' closes before hotkeys or the tray icon exist.
+        ' closes before hotkeys or the tray icon exist. The close is queued until the form is
+        ' shown: Mono cannot close this minimized form while it is still loading.
         If Not VerifyAppDataFiles() Then
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
             Exit Sub
         End If
 

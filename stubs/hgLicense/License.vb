@@ -56,8 +56,8 @@ Public Class License
     ''' validated.
     ''' </summary>
     Public Function IsLicensed() As Boolean
-        mstrErrorString = "no licence for " & If(mstrProgram.Length > 0, mstrProgram, "this program") & _
-            " can be validated on this system" & If(mstrLicenseFile.Length > 0, " (" & mstrLicenseFile & ")", "") & "."
+        mstrErrorString = "no licence for " & If(Len(mstrProgram) > 0, mstrProgram, "this program") & _
+            " can be validated on this system" & If(Len(mstrLicenseFile) > 0, " (" & mstrLicenseFile & ")", "") & "."
         Return False
     End Function
 

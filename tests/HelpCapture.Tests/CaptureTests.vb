@@ -39,12 +39,14 @@ Public Class CaptureTests
     End Function
 
     ''' <summary>
-    ''' Runs Capture.Execute while a timer plays the user: each form that shows up is handed to
-    ''' act once it is visible. What was seen is returned in order; Mono's message box is
-    ''' recorded with its text and closed.
+    ''' Runs Capture.Execute while a timer plays the user: each of the program's forms that shows
+    ''' up is handed to act while it is visible. What was seen is returned in order; Mono's message
+    ''' box is recorded with its text and closed. After 20 s every form is closed, so a failing
+    ''' capture ends instead of waiting for a user.
     ''' </summary>
     Private Shared Function ExecuteAsUser(lCapture As Capture, act As Action(Of Form, List(Of String))) As List(Of String)
         Dim seen As New List(Of String)
+        Dim deadline As Date = Now.AddSeconds(20)
         Using timer As New System.Windows.Forms.Timer With {.Interval = 150}
             AddHandler timer.Tick,
                 Sub()
@@ -53,7 +55,9 @@ Public Class CaptureTests
                         If frm.GetType().Name = "MessageBoxForm" Then
                             seen.Add("message: " & CStr(frm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm)))
                             frm.Close()
-                        Else
+                        ElseIf Now > deadline Then
+                            frm.Close()
+                        ElseIf frm.GetType().Assembly Is GetType(Capture).Assembly Then
                             act(frm, seen)
                         End If
                     Next
@@ -81,9 +85,12 @@ Public Class CaptureTests
                         Dim selection = CType(frm, frmCaptureWindowSelection)
                         If Not log.Contains("selection") Then
                             log.Add("selection")
+                            ' The target stands for another program's window, which the modal
+                            ' selection does not disable.
+                            target.Enabled = True
                             Cursor.Position = New Point(140, 100)
                         ElseIf selection.Point = New Point(140, 100) AndAlso selection.AccessibleObject IsNot Nothing Then
-                            log.Add("hovered " & selection.txtCaption.Text & "/" & selection.txtName.Text & "/" & selection.txtClass.Text & "/" & selection.txtLocation.Text)
+                            log.Add("hovered " & selection.txtCaption.Text)
                             selection.cmdCapture.PerformClick()
                         End If
                     End If
