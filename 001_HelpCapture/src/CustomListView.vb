@@ -66,7 +66,9 @@ Public Class CustomListView
         ' Example: rows A B C D, drag A onto C, giving index 3, then B C A D after removal.
         If dropIndex > SelectedItems(0).Index Then dropIndex += 1
 
-        ' Insert the items in the new order
+        ' Insert the items in the new order. The dragged rows are noted first: a clone can take
+        ' over the selection (Mono copies Selected), so SelectedItems cannot name them later.
+        Dim oldItems As New ArrayList(SelectedItems)
         Dim tempArray As New ArrayList(SelectedItems.Count)
         For Each item As ListViewItem In SelectedItems
             tempArray.Add(item.Clone)
@@ -78,7 +80,7 @@ Public Class CustomListView
         Next
 
         ' Remove the old items
-        For Each item As ListViewItem In SelectedItems
+        For Each item As ListViewItem In oldItems
             Items.Remove(item)
         Next
     End Sub

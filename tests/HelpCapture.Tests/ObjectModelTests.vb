@@ -81,8 +81,6 @@ Public Class ObjectModelTests
                     Dim f = System.Windows.Forms.Application.OpenForms.OfType(Of frmCaptureSettings).FirstOrDefault()
                     If f Is Nothing OrElse Not f.Visible OrElse done Then Return
                     done = True
-                    f.Refresh() : System.Windows.Forms.Application.DoEvents()
-                    System.Diagnostics.Process.Start("import", "-window root /tmp/settings-dlg.png").WaitForExit()
                     Try
                         Assert.Equal({"tabImage"}, f.tbcSettings.TabPages.Cast(Of TabPage).Select(Function(p) p.Name))
                         Assert.Equal(strJpg, f.txtImageFileFullName.Text)

@@ -158,6 +158,11 @@ Public Class OptionsDialogTests
                       f.txtListItemEdit.AppendText(""" & more")
                       f.ExtraTextsListView.Focus()
                       f.ExtraTextsListView.Items(3).Checked = True
+                      ' Dragged onto the first row, the second row goes first.
+                      f.ExtraTextsListView.Items(1).Selected = True
+                      Dim target As Point = f.ExtraTextsListView.PointToScreen(f.ExtraTextsListView.Items(0).Bounds.Location + New Size(30, 2))
+                      GetType(CustomListView).GetMethod("OnDragDrop", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.ExtraTextsListView,
+                          {New DragEventArgs(New DataObject("Reorder"), 0, target.X, target.Y, DragDropEffects.Move, DragDropEffects.Move)})
                       ' A later edit elsewhere must not drop the extra texts.
                       f.txtDirToSaveTexts.Text = "Texts"
                       f.cmdOk.PerformClick()
@@ -165,11 +170,11 @@ Public Class OptionsDialogTests
 
         Dim lines = File.ReadAllLines(xsl).Select(Function(l) l.Trim()).ToList()
         Dim at As Integer = lines.IndexOf("<!--begin extra nodes -->")
-        Assert.Equal({"<xsl:if test=""string(@Description)"">",
-                      "<Node Text=""{@Description}"" Nodetype=""Description"" Include=""false""/>",
-                      "</xsl:if>",
-                      "<xsl:if test=""string(@KeyboardShortcut)"">",
+        Assert.Equal({"<xsl:if test=""string(@KeyboardShortcut)"">",
                       "<Node Text=""Press {@KeyboardShortcut}"" Nodetype=""KeyboardShortcut"" Include=""true""/>",
+                      "</xsl:if>",
+                      "<xsl:if test=""string(@Description)"">",
+                      "<Node Text=""{@Description}"" Nodetype=""Description"" Include=""false""/>",
                       "</xsl:if>",
                       "<xsl:if test=""string(@Value) and string(@Name)"">",
                       "<Node Text=""{@Value} of {@Name}"" Nodetype=""ValueName"" Include=""true""/>",
@@ -180,7 +185,7 @@ Public Class OptionsDialogTests
         transform.Load(xsl)
 
         RunDialog(Sub(f)
-                      Assert.Equal({"{@Description} [ ]", "Press {@KeyboardShortcut} [x]", "{@Value} of {@Name} [x]", "Role ""{@RoleText}"" & more [x]"}, ExtraTexts(f))
+                      Assert.Equal({"Press {@KeyboardShortcut} [x]", "{@Description} [ ]", "{@Value} of {@Name} [x]", "Role ""{@RoleText}"" & more [x]"}, ExtraTexts(f))
                   End Sub)
     End Sub
 
