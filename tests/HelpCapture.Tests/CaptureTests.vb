@@ -9,32 +9,18 @@ Imports HelpCapture.Application
 ''' </summary>
 Public Class CaptureTests
 
-    ''' <summary>Calls a private member of a Screenshot.</summary>
-    Private Shared Function CallPrivate(shot As Screenshot, name As String, ParamArray args() As Object) As Object
-        Return GetType(Screenshot).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(shot, args)
-    End Function
-
     Private Shared Function NewFolder() As String
         Dim folder As String = Path.Combine(TestEnvironment.TempHome, Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)
         Return folder
     End Function
 
-    ''' <summary>Lets the forms draw themselves for the given time.</summary>
-    Private Shared Sub Pump(milliseconds As Integer)
-        Dim until As Date = Now.AddMilliseconds(milliseconds)
-        Do While Now < until
-            System.Windows.Forms.Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
-    End Sub
-
     Private Shared Function ShowTargetForm(color As Color, bounds As Rectangle) As Form
         Dim frm As New Form With {.Text = "Capture Target", .FormBorderStyle = FormBorderStyle.None, .BackColor = color,
                                   .StartPosition = FormStartPosition.Manual, .ShowInTaskbar = False}
         frm.SetDesktopBounds(bounds.X, bounds.Y, bounds.Width, bounds.Height)
         frm.Show()
-        Pump(500)
+        TestEnvironment.Pump(500)
         Return frm
     End Function
 
@@ -136,7 +122,7 @@ Public Class CaptureTests
             Dim shot As New Screenshot With {.ParentCapture = lCapture, .Rectangle = frm.DesktopBounds,
                                              .CaptureType = Screenshot.hcctCaptureType.hcctCaptureRectangle}
             shot.CaptureImage()
-            Assert.Equal(50, CallPrivate(shot, "ResizeImage"))
+            Assert.Equal(50, TestEnvironment.CallPrivate(shot, "ResizeImage"))
             Assert.True(shot.SaveImage())
         End Using
 
@@ -163,7 +149,7 @@ Public Class CaptureTests
         Dim shot As New Screenshot With {.ParentCapture = lCapture}
         GetType(Screenshot).GetField("mobjImage", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(shot, New Bitmap(400, 200))
 
-        Assert.Equal(percent, CallPrivate(shot, "ResizeImage"))
+        Assert.Equal(percent, TestEnvironment.CallPrivate(shot, "ResizeImage"))
         Assert.Equal(New Size(width, height), shot.image.Size)
     End Sub
 
@@ -175,18 +161,18 @@ Public Class CaptureTests
         Dim shot As New Screenshot With {.ParentCapture = New Capture}
 
         AppSettings.AutomaticNameEnabled = True
-        Assert.Equal(name, CallPrivate(shot, "AddIndex", name))
+        Assert.Equal(name, TestEnvironment.CallPrivate(shot, "AddIndex", name))
         File.WriteAllText(name, "")
-        Assert.Equal(Path.Combine(folder, "shot1.png"), CallPrivate(shot, "AddIndex", name))
+        Assert.Equal(Path.Combine(folder, "shot1.png"), TestEnvironment.CallPrivate(shot, "AddIndex", name))
         File.WriteAllText(Path.Combine(folder, "shot3.png"), "")
         File.WriteAllText(Path.Combine(folder, "shot12.bmp"), "")
-        Assert.Equal(Path.Combine(folder, "shot13.png"), CallPrivate(shot, "AddIndex", name))
+        Assert.Equal(Path.Combine(folder, "shot13.png"), TestEnvironment.CallPrivate(shot, "AddIndex", name))
         AppSettings.AutomaticNameEnabled = False
-        Assert.Equal(name, CallPrivate(shot, "AddIndex", name))
+        Assert.Equal(name, TestEnvironment.CallPrivate(shot, "AddIndex", name))
 
-        Assert.Equal("page_" & Format(Now, "yyyyMMdd") & "_[hhmmss]", CallPrivate(shot, "ReplaceSubst", "page_[YYYYMMDD]_[hhmmss]"))
+        Assert.Equal("page_" & Format(Now, "yyyyMMdd") & "_[hhmmss]", TestEnvironment.CallPrivate(shot, "ReplaceSubst", "page_[YYYYMMDD]_[hhmmss]"))
         GetType(Screenshot).GetField("mTopObjectName", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(shot, "My Window *?/1")
-        Assert.Equal("My_Window_1", CallPrivate(shot, "ReplaceSubst", "[Top Object Name]"))
+        Assert.Equal("My_Window_1", TestEnvironment.CallPrivate(shot, "ReplaceSubst", "[Top Object Name]"))
     End Sub
 
     <Fact>

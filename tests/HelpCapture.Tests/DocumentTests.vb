@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Xml
 
 ''' <summary>
@@ -8,11 +7,6 @@ Imports System.Xml
 ''' </summary>
 Public Class DocumentTests
 
-    ''' <summary>Calls a private member of Screenshot.</summary>
-    Private Shared Function CallScreenshot(name As String, ParamArray args() As Object) As Object
-        Return GetType(Screenshot).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(New Screenshot, args)
-    End Function
-
     ''' <summary>
     ''' Runs the chain over a capture XML; returns the tree XML (what Capture Viewer gets) and the
     ''' HTML document (the template with its bookmarks filled).
@@ -20,19 +14,19 @@ Public Class DocumentTests
     Private Shared Function RunChain(capture As MemoryStream, ByRef html As String) As XmlDocument
         TestEnvironment.ResetSettings()
         File.Copy(Path.Combine(AppSettings.AppPath, "capture2tree.xsl"), Path.Combine(AppSettings.AppDataFolder, "capture2tree.xsl"), True)
-        Dim cleaned = CType(CallScreenshot("XmlTransform", capture, Path.Combine(AppSettings.AppPath, "cleancapture.xsl"), False, Nothing), MemoryStream)
-        Dim treeStream = CType(CallScreenshot("XmlTransform", New MemoryStream(cleaned.ToArray), Path.Combine(AppSettings.AppDataFolder, "capture2tree.xsl"), False, Nothing), MemoryStream)
+        Dim cleaned = CType(TestEnvironment.CallPrivate(New Screenshot, "XmlTransform", capture, Path.Combine(AppSettings.AppPath, "cleancapture.xsl"), False, Nothing), MemoryStream)
+        Dim treeStream = CType(TestEnvironment.CallPrivate(New Screenshot, "XmlTransform", New MemoryStream(cleaned.ToArray), Path.Combine(AppSettings.AppDataFolder, "capture2tree.xsl"), False, Nothing), MemoryStream)
         Dim tree As New XmlDocument
         tree.Load(New MemoryStream(treeStream.ToArray))
 
         Assert.True(File.Exists(AppSettings.HtmlTemplate), "the default HTML template ships")
         html = File.ReadAllText(AppSettings.HtmlTemplate)
-        Dim bookmarks = CType(CallScreenshot("GetBookmarks", html), Collection)
+        Dim bookmarks = CType(TestEnvironment.CallPrivate(New Screenshot, "GetBookmarks", html), Collection)
         Assert.Equal(1, bookmarks.Count)
         For Each bookmark As String In bookmarks
             Dim xsl As String = Path.Combine(AppSettings.AppPath, "tree2html" & bookmark.Trim("["c, "]"c) & ".xsl")
             Assert.True(File.Exists(xsl), xsl)
-            html = html.Replace(bookmark, CStr(CallScreenshot("XmlTransform2", New MemoryStream(treeStream.ToArray), xsl, Nothing)))
+            html = html.Replace(bookmark, CStr(TestEnvironment.CallPrivate(New Screenshot, "XmlTransform2", New MemoryStream(treeStream.ToArray), xsl, Nothing)))
         Next
         Return tree
     End Function

@@ -21,7 +21,7 @@ Public Class OptionsDialogTests
     Private Sub RunDialog(action As Action(Of frmOptions))
         Dim failure As Exception = Nothing
         Using form As New frmOptions, timer As New Timer With {.Interval = 50}
-            AddHandler timer.Tick, AddressOf CloseMessageBoxes
+            AddHandler timer.Tick, Sub() TestEnvironment.CloseMessageBoxes(mMessages)
             AddHandler form.Shown, Sub()
                                        Try
                                            action(form)
@@ -34,16 +34,6 @@ Public Class OptionsDialogTests
             form.ShowDialog()
         End Using
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
-    End Sub
-
-    Private Sub CloseMessageBoxes(sender As Object, e As EventArgs)
-        For Each open As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form).ToList()
-            Dim text As FieldInfo = open.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-            If text IsNot Nothing AndAlso open.Visible Then
-                mMessages.Add(CStr(text.GetValue(open)))
-                open.Close()
-            End If
-        Next
     End Sub
 
     Private Shared Function SavedOptions() As ConfigManager.Options

@@ -1,5 +1,4 @@
 Imports System.Linq
-Imports System.Reflection
 Imports System.Runtime.ExceptionServices
 
 ''' <summary>
@@ -28,13 +27,7 @@ Public Class SettingsTests
         Using form As New frmScreenCapture, timer As New Timer With {.Interval = 100}
             AddHandler timer.Tick,
                 Sub()
-                    For Each open As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form).ToList()
-                        Dim text As FieldInfo = open.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                        If text IsNot Nothing AndAlso open.Visible Then
-                            mMessages.Add(CStr(text.GetValue(open)))
-                            open.Close()
-                        End If
-                    Next
+                    TestEnvironment.CloseMessageBoxes(mMessages)
                     If check IsNot Nothing AndAlso Not checked AndAlso form.NotifyIcon1.Visible Then
                         checked = True
                         Try

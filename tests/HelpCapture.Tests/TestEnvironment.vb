@@ -1,3 +1,4 @@
+Imports System.Linq
 Imports System.Reflection
 
 ''' <summary>
@@ -24,4 +25,29 @@ Friend Module TestEnvironment
         Next
         AppSettings.CreateOptionsFileIfNotExists()
     End Sub
+
+    ''' <summary>Lets the forms draw themselves for the given time.</summary>
+    Friend Sub Pump(milliseconds As Integer)
+        Dim until As Date = Now.AddMilliseconds(milliseconds)
+        Do While Now < until
+            System.Windows.Forms.Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+    End Sub
+
+    ''' <summary>Closes every visible message box, adding its text to messages.</summary>
+    Friend Sub CloseMessageBoxes(messages As List(Of String))
+        For Each open As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form).ToList()
+            Dim text As FieldInfo = open.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+            If text IsNot Nothing AndAlso open.Visible Then
+                messages.Add(CStr(text.GetValue(open)))
+                open.Close()
+            End If
+        Next
+    End Sub
+
+    ''' <summary>Calls a private member of a Screenshot.</summary>
+    Friend Function CallPrivate(shot As Screenshot, name As String, ParamArray args() As Object) As Object
+        Return GetType(Screenshot).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(shot, args)
+    End Function
 End Module

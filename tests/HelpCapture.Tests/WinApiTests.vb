@@ -8,21 +8,13 @@ Imports System.Xml
 ''' </summary>
 Public Class WinApiTests
 
-    Private Shared Sub Pump(milliseconds As Integer)
-        Dim until As Date = Now.AddMilliseconds(milliseconds)
-        Do While Now < until
-            System.Windows.Forms.Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
-    End Sub
-
     ''' <summary>A form holding one button, placed clear of the selection form.</summary>
     Private Shared Function ShowTarget() As Form
         Dim frm As New Form With {.Text = "WinApi Target", .StartPosition = FormStartPosition.Manual, .ShowInTaskbar = False}
         frm.SetDesktopBounds(40, 60, 320, 220)
         frm.Controls.Add(New Button With {.Text = "Press Me", .Location = New Point(20, 20), .Size = New Size(100, 30)})
         frm.Show()
-        Pump(300)
+        TestEnvironment.Pump(300)
         Return frm
     End Function
 
@@ -83,7 +75,7 @@ Public Class WinApiTests
             Dim sel As New frmCaptureWindowSelection With {.StartPosition = FormStartPosition.Manual, .Location = New Point(800, 600)}
             Dim tick As MethodInfo = GetType(frmCaptureWindowSelection).GetMethod("tmMouseTracking_Tick", BindingFlags.NonPublic Or BindingFlags.Instance)
             sel.Show()
-            Pump(200)
+            TestEnvironment.Pump(200)
             Try
                 Dim rcWindow As Rectangle = User32.GetWindowRectangle(frm.Handle)
                 Cursor.Position = New Point(rcWindow.Left + 2, rcWindow.Top + 100)
