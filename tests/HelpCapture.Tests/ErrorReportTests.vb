@@ -63,4 +63,35 @@ Public Class ErrorReportTests
         Assert.Equal(Replace(strShown, vbCrLf, "<br>"), strBody)
     End Sub
 
+    ''' <summary>
+    ''' When CDO cannot send (no recipient), Send falls back to a mailto URL opened by the desktop
+    ''' (xdg-open, here a script that notes the URL): spaces and line breaks encoded, and a URL over
+    ''' 2000 characters cut after its last whole line break.
+    ''' </summary>
+    <Fact>
+    Public Sub SendFallsBackToMailtoUrlCutAtLastLineBreak()
+        Dim strBin As String = Path.Combine(TestEnvironment.TempHome, "bin")
+        Dim strOpened As String = Path.Combine(strBin, "opened.txt")
+        Directory.CreateDirectory(strBin)
+        File.WriteAllText(Path.Combine(strBin, "xdg-open"), "#!/bin/sh" & vbLf & "printf '%s' ""$1"" > """ & strOpened & """" & vbLf)
+        Process.Start("chmod", "+x """ & Path.Combine(strBin, "xdg-open") & """").WaitForExit()
+        Dim strPath As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", strBin & ":" & strPath)
+        Try
+            Dim objMail As New CMailToProtocol With {.Subject = "Error report"}
+            objMail.BodyText = String.Join(vbCrLf, Enumerable.Repeat("line of the report", 150))
+            Assert.True(objMail.Send())
+            For i As Integer = 1 To 50
+                If File.Exists(strOpened) Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
+            Dim strUrl As String = File.ReadAllText(strOpened)
+            Assert.StartsWith("mailto:?Subject=Error%20report&Body=line%20of%20the%20report%0d%0aline", strUrl)
+            Assert.EndsWith("report%0d%0a...", strUrl)
+            Assert.InRange(strUrl.Length, 1980, 2003)
+        Finally
+            Environment.SetEnvironmentVariable("PATH", strPath)
+        End Try
+    End Sub
+
 End Class
