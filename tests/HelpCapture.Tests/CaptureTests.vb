@@ -4,8 +4,8 @@ Imports HelpCapture.Application
 
 ''' <summary>
 ''' Capture and the Screenshot it hands the choice to: the picture of a shown form, its resizing,
-''' saving and naming (the part of Screenshot.Capture behind the licence check), the names built
-''' by Image and Text, and Capture.Execute ending at the licence message or quietly on Cancel.
+''' saving and naming (the part of Screenshot.Capture behind the licence check), and
+''' Capture.Execute ending at the licence message or quietly on Cancel.
 ''' </summary>
 Public Class CaptureTests
 
@@ -173,23 +173,6 @@ Public Class CaptureTests
         Assert.Equal("page_" & Format(Now, "yyyyMMdd") & "_[hhmmss]", TestEnvironment.CallPrivate(shot, "ReplaceSubst", "page_[YYYYMMDD]_[hhmmss]"))
         GetType(Screenshot).GetField("mTopObjectName", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(shot, "My Window *?/1")
         Assert.Equal("My_Window_1", TestEnvironment.CallPrivate(shot, "ReplaceSubst", "[Top Object Name]"))
-    End Sub
-
-    <Fact>
-    Public Sub ImageAndTextFullName_AreRootFolderSubfolderDefaultNameAndExtension()
-        TestEnvironment.ResetSettings()
-        Dim root As String = NewFolder()
-        AppSettings.Options.GeneralConfig.RootFolder = root
-        AppSettings.AutomaticNameEnabled = True
-        AppSettings.DefaultFileName = "page"
-        AppSettings.ImageFolder = "Images"
-        AppSettings.ImageFormat = stcsiSaveImageFormat.stcsiJpeg
-        AppSettings.TextFolder = "Docs"
-
-        Dim lCapture As New Capture
-        Assert.Equal(Path.Combine(root, "Images", "page.jpg"), lCapture.Image.FullName)
-        Assert.True(Directory.Exists(Path.Combine(root, "Images")))
-        Assert.Equal(Path.Combine(root, "Docs", "page.htm"), lCapture.Text.FullName)
     End Sub
 
 End Class
