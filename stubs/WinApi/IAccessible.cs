@@ -39,7 +39,7 @@ namespace WinApi
                 throw new ArgumentException("Only CHILDID_SELF names an element of this object.", "varChild");
         }
 
-        List<IAccessible> Children
+        internal List<IAccessible> Children
         {
             get
             {
@@ -59,7 +59,7 @@ namespace WinApi
         public string accName(object varChild = null)
         {
             CheckSelf(varChild);
-            var control = Windows.Control(hWnd);
+            var control = Windows.ControlOf(hWnd);
             if (control != null && !string.IsNullOrEmpty(control.AccessibleName)) return control.AccessibleName;
             var text = Windows.Text(hWnd);
             return text.Length > 0 ? text : null;
@@ -74,7 +74,7 @@ namespace WinApi
         {
             CheckSelf(varChild);
             if (!client) return ROLE_WINDOW;
-            var control = Windows.Control(hWnd);
+            var control = Windows.ControlOf(hWnd);
             if (control == null) return ROLE_CLIENT;
             var role = control.AccessibleRole != AccessibleRole.Default ? control.AccessibleRole : control.AccessibilityObject.Role;
             return role == AccessibleRole.Default || role == AccessibleRole.None ? ROLE_CLIENT : (int)role;
@@ -84,7 +84,7 @@ namespace WinApi
         {
             CheckSelf(varChild);
             int state = Windows.IsVisible(hWnd) ? 0 : STATE_INVISIBLE;
-            var control = Windows.Control(hWnd);
+            var control = Windows.ControlOf(hWnd);
             if (control != null)
             {
                 if (!control.Enabled) state |= STATE_UNAVAILABLE;
@@ -97,7 +97,7 @@ namespace WinApi
         string Accessibility.IAccessible.get_accDescription(object varChild)
         {
             CheckSelf(varChild);
-            var control = Windows.Control(hWnd);
+            var control = Windows.ControlOf(hWnd);
             return control == null ? null : control.AccessibleDescription;
         }
 
@@ -122,11 +122,6 @@ namespace WinApi
             int i = varChild is int ? (int)varChild : 0;
             if (i < 1 || i > Children.Count) throw new ArgumentException("No child " + varChild, "varChild");
             return Children[i - 1];
-        }
-
-        internal List<IAccessible> ChildObjects
-        {
-            get { return Children; }
         }
 
         /// <summary>The client part's parent is its window part; a window's parent is its parent window's client part.</summary>

@@ -72,7 +72,7 @@ namespace WinApi
             var own = paccContainer as IAccessible;
             pcObtained = 0;
             if (own == null || rgvarChildren == null || iChildStart < 0) return unchecked((uint)E_INVALIDARG);
-            var children = own.ChildObjects;
+            var children = own.Children;
             for (int i = iChildStart; i < children.Count && pcObtained < cChildren && pcObtained < rgvarChildren.Length; i++)
                 rgvarChildren[pcObtained++] = children[i];
             return pcObtained == cChildren ? (uint)S_OK : S_FALSE;
@@ -82,7 +82,7 @@ namespace WinApi
         public static uint GetRoleText(uint dwRole, StringBuilder lpszRole, uint cchRoleMax)
         {
             var text = dwRole < roles.Length ? roles[dwRole] : null;
-            return text == null ? 0 : Copy(text, lpszRole, (int)cchRoleMax);
+            return text == null ? 0 : (uint)Windows.Copy(text, lpszRole, (int)cchRoleMax);
         }
 
         /// <summary>The words of the set state bits, joined with ", "; "normal" for none.</summary>
@@ -94,19 +94,9 @@ namespace WinApi
             var text = dwState == 0 ? "normal" : words.ToString();
             if (szState == null) return text.Length;
             var buffer = new StringBuilder();
-            var count = (int)Copy(text, buffer, cchStateMax);
+            var count = Windows.Copy(text, buffer, cchStateMax);
             szState = buffer.ToString() + (szState.Length > count ? szState.Substring(count) : "");
             return count;
-        }
-
-        static uint Copy(string text, StringBuilder buffer, int max)
-        {
-            if (buffer == null) return (uint)text.Length;
-            if (max <= 0) return 0;
-            if (text.Length > max - 1) text = text.Substring(0, max - 1);
-            buffer.Length = 0;
-            buffer.Append(text);
-            return (uint)text.Length;
         }
     }
 }

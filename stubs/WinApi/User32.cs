@@ -70,22 +70,12 @@ namespace WinApi
 
         public static int GetWindowText(IntPtr hWnd, StringBuilder lpString, int nMaxCount)
         {
-            return Copy(Windows.IsWindow(hWnd) ? Windows.Text(hWnd) : "", lpString, nMaxCount);
+            return Windows.Copy(Windows.IsWindow(hWnd) ? Windows.Text(hWnd) : "", lpString, nMaxCount);
         }
 
         public static int GetClassName(IntPtr hWnd, StringBuilder lpClassName, int nMaxCount)
         {
-            return Copy(Windows.IsWindow(hWnd) ? Windows.ClassName(hWnd) : "", lpClassName, nMaxCount);
-        }
-
-        /// <summary>Copies as much of text as fits with its terminating zero; returns the count copied.</summary>
-        static int Copy(string text, StringBuilder buffer, int max)
-        {
-            if (max <= 0) return 0;
-            if (text.Length > max - 1) text = text.Substring(0, max - 1);
-            buffer.Length = 0;
-            buffer.Append(text);
-            return text.Length;
+            return Windows.Copy(Windows.IsWindow(hWnd) ? Windows.ClassName(hWnd) : "", lpClassName, nMaxCount);
         }
 
         /// <summary>Child and sibling windows in z-order (topmost first), as GetWindow walks them.</summary>
@@ -152,7 +142,7 @@ namespace WinApi
         /// <summary>A form's MainMenu; X windows and other controls have no menu bar.</summary>
         public static int GetMenu(int hWnd)
         {
-            var form = Windows.Control(new IntPtr(hWnd)) as System.Windows.Forms.Form;
+            var form = Windows.ControlOf(new IntPtr(hWnd)) as System.Windows.Forms.Form;
             return form != null && form.Menu != null ? HandleOf(form.Menu) : 0;
         }
 

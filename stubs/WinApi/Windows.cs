@@ -73,7 +73,8 @@ namespace WinApi
             get { lock (sync) return XDefaultRootWindow(Display); }
         }
 
-        static System.Windows.Forms.Control ControlOf(IntPtr hWnd)
+        /// <summary>The Mono control a handle names, if it is one of this program's.</summary>
+        public static System.Windows.Forms.Control ControlOf(IntPtr hWnd)
         {
             return hWnd == IntPtr.Zero ? null : System.Windows.Forms.Control.FromHandle(hWnd);
         }
@@ -252,9 +253,18 @@ namespace WinApi
             }
         }
 
-        public static System.Windows.Forms.Control Control(IntPtr hWnd)
+        /// <summary>
+        /// Copies as much of text into buffer as fits with its terminating zero, as the API's
+        /// string functions do; returns the count copied, or the text's length without a buffer.
+        /// </summary>
+        public static int Copy(string text, System.Text.StringBuilder buffer, int max)
         {
-            return ControlOf(hWnd);
+            if (buffer == null) return text.Length;
+            if (max <= 0) return 0;
+            if (text.Length > max - 1) text = text.Substring(0, max - 1);
+            buffer.Length = 0;
+            buffer.Append(text);
+            return text.Length;
         }
 
         /// <summary>Copies a structure through its native layout, as a native call would see it.</summary>
