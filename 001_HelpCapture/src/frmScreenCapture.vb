@@ -128,11 +128,7 @@ Friend Class frmScreenCapture
 
         ' The hotkeys are read from the options first; RegHotkeys also replaces the designer's
         ' menu shortcut keys with them.
-        Dim lOptions As ConfigManager.Options = ConfigManager.Options.Open(AppSettings.OptionsFile)
-        GetHotkey(lOptions, HotkeyKind.hchkCaptureImage, mHotkeyCaptureImage, mHotkeyModifiersCaptureImage)
-        GetHotkey(lOptions, HotkeyKind.hchkDragDropCapturedItems, mHotkeyDragDropCapturedItems, mHotkeyModifiersDragDropCapturedItems)
-        GetHotkey(lOptions, HotkeyKind.hchkGenerateDocument, mHotkeyGenerateDocument, mHotkeyModifiersGenerateDocument)
-        GetHotkey(lOptions, HotkeyKind.hchkImageToClipboard, mHotkeyImageToClipboard, mHotkeyModifiersImageToClipboard)
+        GetHotkeys()
         RegHotkeys()
         AddIconToTray()
 
@@ -177,11 +173,7 @@ Friend Class frmScreenCapture
         ' Busy swaps in the empty tray menu and blocks RunCapture while the options dialog is
         ' open.
         Busy(True)
-        Dim lOptions As ConfigManager.Options = ConfigManager.Options.Open(AppSettings.OptionsFile)
-        GetHotkey(lOptions, HotkeyKind.hchkCaptureImage, mHotkeyCaptureImage, mHotkeyModifiersCaptureImage)
-        GetHotkey(lOptions, HotkeyKind.hchkDragDropCapturedItems, mHotkeyDragDropCapturedItems, mHotkeyModifiersDragDropCapturedItems)
-        GetHotkey(lOptions, HotkeyKind.hchkGenerateDocument, mHotkeyGenerateDocument, mHotkeyModifiersGenerateDocument)
-        GetHotkey(lOptions, HotkeyKind.hchkImageToClipboard, mHotkeyImageToClipboard, mHotkeyModifiersImageToClipboard)
+        GetHotkeys()
         ' While the dialog is open the global hotkeys are unregistered, so pressing them there
         ' starts no capture.
         UnregHotkeys()
@@ -189,13 +181,20 @@ Friend Class frmScreenCapture
         frmOptionsVar.ShowDialog()
         ' Options are read again because the dialog may have saved new hotkeys; RegHotkeys then
         ' uses the new values.
-        lOptions = ConfigManager.Options.Open(AppSettings.OptionsFile)
+        GetHotkeys()
+        RegHotkeys()
+        Busy(False)
+    End Sub
+
+    ''' <summary>
+    ''' Reads the four hotkeys from the options file into the hotkey fields.
+    ''' </summary>
+    Private Sub GetHotkeys()
+        Dim lOptions As ConfigManager.Options = ConfigManager.Options.Open(AppSettings.OptionsFile)
         GetHotkey(lOptions, HotkeyKind.hchkCaptureImage, mHotkeyCaptureImage, mHotkeyModifiersCaptureImage)
         GetHotkey(lOptions, HotkeyKind.hchkDragDropCapturedItems, mHotkeyDragDropCapturedItems, mHotkeyModifiersDragDropCapturedItems)
         GetHotkey(lOptions, HotkeyKind.hchkGenerateDocument, mHotkeyGenerateDocument, mHotkeyModifiersGenerateDocument)
         GetHotkey(lOptions, HotkeyKind.hchkImageToClipboard, mHotkeyImageToClipboard, mHotkeyModifiersImageToClipboard)
-        RegHotkeys()
-        Busy(False)
     End Sub
 
     Private Sub GetHotkey(ByVal options As ConfigManager.Options, _
