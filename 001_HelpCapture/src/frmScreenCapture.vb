@@ -46,6 +46,18 @@ Friend Class frmScreenCapture
     Private dummy As New ContextMenuStrip
     Private mBusy As Boolean
 
+    ''' <summary>
+    ''' A popup window (WS_POPUP), which no window manager frames: hidden as soon as it is shown,
+    ''' it leaves no empty frame on screen.
+    ''' </summary>
+    Protected Overrides ReadOnly Property CreateParams() As CreateParams
+        Get
+            Dim cp As CreateParams = MyBase.CreateParams
+            cp.Style = cp.Style Or &H80000000
+            Return cp
+        End Get
+    End Property
+
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
         Const WM_HOTKEY As Integer = &H312
         Select Case m.Msg
@@ -136,7 +148,9 @@ Friend Class frmScreenCapture
         mnuCaptureWindow.CheckOnClick = True
         mnuCaptureWindow.Checked = True
 
-        Me.Visible = False
+        ' Hidden once shown: Mono shows the form after Load whatever Load sets, and honours
+        ' Opacity only under a compositing window manager.
+        Me.BeginInvoke(New MethodInvoker(AddressOf Me.Hide))
     End Sub
 
     Private Sub AddIconToTray()

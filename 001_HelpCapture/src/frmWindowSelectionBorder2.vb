@@ -32,15 +32,14 @@ Friend Class frmWindowSelectionBorder2
     End Sub
 
     ''' <summary>
-    ''' Closes the outline with its edges. The form is enabled first: Mono ignores Close on a
-    ''' disabled form.
+    ''' Closes the outline with its edges. They are disposed, not closed: Mono ignores Close on a
+    ''' disabled form, and on any other form while a modal dialog runs.
     ''' </summary>
     Public Shadows Sub Close()
-        Enabled = True
-        MyBase.Close()
         For Each frmEdge As BorderEdge In mfrmEdges
             frmEdge.Dispose()
         Next
+        Dispose()
     End Sub
 
 End Class
@@ -61,6 +60,18 @@ Friend Class BorderEdge
         BackColor = Color.Red
         MinimumSize = New Size(1, 1)
     End Sub
+
+    ''' <summary>
+    ''' A popup window (WS_POPUP): no window manager frames it or holds it to a minimum size, so
+    ''' the edge stays as thin as it is set.
+    ''' </summary>
+    Protected Overrides ReadOnly Property CreateParams() As CreateParams
+        Get
+            Dim cp As CreateParams = MyBase.CreateParams
+            cp.Style = cp.Style Or &H80000000
+            Return cp
+        End Get
+    End Property
 
     Protected Overrides ReadOnly Property ShowWithoutActivation() As Boolean
         Get

@@ -46,6 +46,9 @@ namespace WinApi
         [DllImport(LibX11)] static extern int XFetchName(IntPtr display, IntPtr w, out IntPtr name);
         [DllImport(LibX11)] static extern int XGetClassHint(IntPtr display, IntPtr w, out XClassHint hint);
         [DllImport(LibX11)] static extern int XFree(IntPtr data);
+        [DllImport(LibX11)] static extern IntPtr XInternAtom(IntPtr display, string name, bool onlyIfExists);
+        [DllImport(LibX11)] static extern int XGetWindowProperty(IntPtr display, IntPtr w, IntPtr property, IntPtr offset, IntPtr length, bool delete, IntPtr reqType,
+            out IntPtr actualType, out int actualFormat, out IntPtr items, out IntPtr bytesAfter, out IntPtr data);
 
         static readonly object sync = new object();
         static IntPtr display;
@@ -98,6 +101,40 @@ namespace WinApi
         static bool Attributes(IntPtr w, out XWindowAttributes a)
         {
             lock (sync) return XGetWindowAttributes(Display, w, out a) != 0;
+        }
+
+        /// <summary>
+        /// The program's window that a top-level X window stands for. A window manager puts each
+        /// program's window into a frame of its own, without WM_NAME or WM_CLASS; the program's
+        /// window is the one inside that carries WM_STATE, found breadth first. Without a window
+        /// manager, or for a window in no frame, it is the top-level window itself.
+        /// </summary>
+        static IntPtr ClientOf(IntPtr topLevel)
+        {
+            IntPtr parent;
+            var queue = new Queue<IntPtr>();
+            queue.Enqueue(topLevel);
+            while (queue.Count > 0)
+            {
+                var w = queue.Dequeue();
+                if (HasWmState(w)) return w;
+                foreach (var child in XChildren(w, out parent)) queue.Enqueue(child);
+            }
+            return topLevel;
+        }
+
+        /// <summary>Carries WM_STATE: a program's top-level window that a window manager manages.</summary>
+        static bool HasWmState(IntPtr w)
+        {
+            IntPtr type, items, after, data;
+            int format;
+            lock (sync)
+            {
+                var wmState = XInternAtom(Display, "WM_STATE", true);
+                if (wmState == IntPtr.Zero || XGetWindowProperty(Display, w, wmState, IntPtr.Zero, IntPtr.Zero, false, IntPtr.Zero, out type, out format, out items, out after, out data) != 0) return false;
+                if (data != IntPtr.Zero) XFree(data);
+                return type != IntPtr.Zero;
+            }
         }
 
         /// <summary>The X window that is the outer frame of a handle.</summary>
@@ -158,12 +195,16 @@ namespace WinApi
             return Attributes(Outer(hWnd), out a) && a.map_state == IsViewable;
         }
 
-        /// <summary>The parent handle; the desktop for a top-level window, zero for the desktop.</summary>
+        /// <summary>
+        /// The parent handle; the desktop for a top-level window (also inside a window manager's
+        /// frame), zero for the desktop.
+        /// </summary>
         public static IntPtr Parent(IntPtr hWnd)
         {
             IntPtr parent;
             if (hWnd == Desktop) return IntPtr.Zero;
             XChildren(Outer(hWnd), out parent);
+            if (parent != Desktop && HasWmState(Outer(hWnd))) return Desktop;
             return parent == IntPtr.Zero || parent == Desktop ? parent : HandleOf(parent);
         }
 
@@ -177,7 +218,7 @@ namespace WinApi
             return Text(w).Length > 0 || ClassName(w).Length > 0;
         }
 
-        /// <summary>The direct child windows, topmost first.</summary>
+        /// <summary>The direct child windows, topmost first; the desktop's are the programs' windows.</summary>
         public static List<IntPtr> Children(IntPtr hWnd)
         {
             IntPtr parent;
@@ -186,7 +227,7 @@ namespace WinApi
             foreach (var w in XChildren(hWnd, out parent))
             {
                 XWindowAttributes a;
-                if (Attributes(w, out a) && a.c_class != InputOnly) result.Add(HandleOf(w));
+                if (Attributes(w, out a) && a.c_class != InputOnly) result.Add(HandleOf(hWnd == Desktop ? ClientOf(w) : w));
             }
             return result;
         }
@@ -194,7 +235,8 @@ namespace WinApi
         /// <summary>
         /// The deepest shown window containing the screen point (another program's window counts as
         /// one), the desktop if no other does. As on Windows, disabled windows are passed over and
-        /// a control's Region, where set, bounds the part of it that counts.
+        /// a control's Region, where set, bounds the part of it that counts; a window manager's
+        /// frame is no window of its own: the program's window inside stands for it.
         /// </summary>
         public static IntPtr FromPoint(Point pt)
         {
@@ -208,10 +250,11 @@ namespace WinApi
                     XWindowAttributes a;
                     if (!Attributes(w, out a) || a.c_class == InputOnly || a.map_state != IsViewable) continue;
                     if (!ScreenRectangle(w).Contains(pt)) continue;
-                    var control = ControlOf(HandleOf(w));
+                    var inner = found == Desktop ? ClientOf(w) : w;
+                    var control = ControlOf(HandleOf(inner));
                     if (control != null && !control.Enabled) continue;
                     if (control != null && control.Region != null && !control.Region.IsVisible(control.PointToClient(pt))) continue;
-                    found = w;
+                    found = inner;
                     deeper = true;
                     break;
                 }

@@ -70,6 +70,28 @@ Public Class WinApiTests
     End Sub
 
     <Fact>
+    Public Sub WindowInsideAWindowManagersFrame_IsTheWindowUnderTheMouse()
+        Dim display As IntPtr = X11.XOpenDisplay(IntPtr.Zero)
+        Try
+            ' A frame with no name, and inside it the program's window, which has WM_STATE.
+            Dim frame As IntPtr = X11.CreateWindow(display, X11.XDefaultRootWindow(display), New Rectangle(900, 700, 220, 160))
+            Dim client As IntPtr = X11.CreateWindow(display, frame, New Rectangle(10, 30, 200, 120))
+            X11.XStoreName(display, client, "Framed Client")
+            X11.SetWmState(display, client)
+            X11.XSync(display, False)
+
+            Assert.Equal(client, User32.WindowFromPoint(1000, 780))
+            Assert.Equal(client, User32.WindowFromPoint(1000, 710))
+            Assert.Equal(client, User32.GetAncestor(client, User32.GA_ROOT))
+            Dim ao As New AccessibleObject
+            Assert.True(ao.Initialize(Nothing, 0, 1000, 780, True, False))
+            Assert.Equal("Framed Client", ao.Name)
+        Finally
+            X11.XCloseDisplay(display)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub SelectionForm_TakesTheWindowNearItsEdge_AndTheObjectInside()
         Using frm As Form = ShowTarget()
             Dim sel As New frmCaptureWindowSelection With {.StartPosition = FormStartPosition.Manual, .Location = New Point(800, 600)}
