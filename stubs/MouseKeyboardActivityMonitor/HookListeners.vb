@@ -1,4 +1,4 @@
-' Stand-in for MouseKeyboardActivityMonitor's hook listeners on this host: they see the messages of this program's own windows.
+' Stand-in for MouseKeyboardActivityMonitor's hook listeners on this host: they see the key and button releases of the whole X display (GlobalHooker).
 
 ''' <summary>
 ''' Common part of the listeners: Enabled subscribes to and unsubscribes from the hooker.
@@ -36,7 +36,7 @@ Public MustInherit Class BaseHookListener
 
 End Class
 
-''' <summary>Raises KeyUp for each key released in one of this program's windows.</summary>
+''' <summary>Raises KeyUp for each key released, whichever window has the focus.</summary>
 Public Class KeyboardHookListener
     Inherits BaseHookListener
 
@@ -51,16 +51,16 @@ Public Class KeyboardHookListener
 
     Protected Overrides Sub ProcessMessage(ByVal m As Message)
         If m.Msg = WM_KEYUP OrElse m.Msg = WM_SYSKEYUP Then
-            ' WParam holds the virtual key code; the modifiers held at the time are added to it.
-            RaiseEvent KeyUp(Me, New KeyEventArgs(CType(m.WParam.ToInt64 And &HFFFF, Keys) Or Control.ModifierKeys))
+            ' WParam holds the virtual key code, LParam the modifiers held at the time.
+            RaiseEvent KeyUp(Me, New KeyEventArgs(CType(m.WParam.ToInt64 And &HFFFF, Keys) Or CType(m.LParam.ToInt32(), Keys)))
         End If
     End Sub
 
 End Class
 
 ''' <summary>
-''' Raises MouseClick when a mouse button is released in one of this program's windows, with the
-''' position in screen coordinates.
+''' Raises MouseClick when a mouse button is released over any window, with the position in
+''' screen coordinates.
 ''' </summary>
 Public Class MouseHookListener
     Inherits BaseHookListener
@@ -87,17 +87,14 @@ Public Class MouseHookListener
             Case Else
                 Return
         End Select
-        ' LParam holds the position in the window's client area: x in the low word, y in the high
-        ' word, both signed.
+        ' LParam holds the position on the screen: x in the low word, y in the high word, both
+        ' signed.
         Dim lp As Long = m.LParam.ToInt64()
         Dim x As Integer = CInt(lp And &HFFFF)
         Dim y As Integer = CInt((lp >> 16) And &HFFFF)
         If x > &H7FFF Then x -= &H10000
         If y > &H7FFF Then y -= &H10000
-        Dim pt As New System.Drawing.Point(x, y)
-        Dim ctl As Control = Control.FromHandle(m.HWnd)
-        If ctl IsNot Nothing Then pt = ctl.PointToScreen(pt)
-        RaiseEvent MouseClick(Me, New MouseEventArgs(button, 1, pt.X, pt.Y, 0))
+        RaiseEvent MouseClick(Me, New MouseEventArgs(button, 1, x, y, 0))
     End Sub
 
 End Class

@@ -16,6 +16,7 @@ namespace WinApi
     {
         const int GW_HWNDFIRST = 0, GW_HWNDLAST = 1, GW_HWNDNEXT = 2, GW_HWNDPREV = 3, GW_CHILD = 5;
         const int GA_PARENT = 1;
+        const uint MAPVK_VSC_TO_VK = 1;
         const int MIIM_STRING = 0x40, MIIM_SUBMENU = 0x4, MIIM_TYPE = 0x10, MFT_SEPARATOR = 0x800;
 
         [StructLayout(LayoutKind.Sequential)]
@@ -44,15 +45,24 @@ namespace WinApi
             return true;
         }
 
-        /// <summary>There are no system-wide hotkeys on this host; registering succeeds and does nothing.</summary>
+        /// <summary>A system-wide hotkey: a key grab on the X root window (see Keyboard).</summary>
         public static bool RegisterHotKey(IntPtr hWnd, int id, int fsModifiers, int vk)
         {
-            return true;
+            return Keyboard.Register(hWnd, id, fsModifiers, vk);
         }
 
         public static bool UnregisterHotKey(IntPtr hWnd, int id)
         {
-            return true;
+            return Keyboard.Unregister(hWnd, id);
+        }
+
+        /// <summary>
+        /// MAPVK_VSC_TO_VK, the one map type asked for: the virtual key of a scan code, which is the
+        /// X keycode on this host; 0 where there is none.
+        /// </summary>
+        public static uint MapVirtualKey(uint uCode, uint uMapType)
+        {
+            return uMapType == MAPVK_VSC_TO_VK ? (uint)Keyboard.VirtualKeyOfKeycode((int)uCode) : 0;
         }
 
         public static bool GetWindowRect<T>(IntPtr hWnd, ref T lpRect) where T : struct

@@ -50,14 +50,14 @@ namespace WinApi
         [DllImport(LibX11)] static extern int XGetWindowProperty(IntPtr display, IntPtr w, IntPtr property, IntPtr offset, IntPtr length, bool delete, IntPtr reqType,
             out IntPtr actualType, out int actualFormat, out IntPtr items, out IntPtr bytesAfter, out IntPtr data);
 
-        static readonly object sync = new object();
+        internal static readonly object sync = new object();
         static IntPtr display;
 
         /// <summary>
         /// Opened on first use. Windows Forms is started first, so that its X error handler, not
         /// Xlib's default one that ends the process, sees a window that has gone meanwhile.
         /// </summary>
-        static IntPtr Display
+        internal static IntPtr Display
         {
             get
             {

@@ -175,4 +175,37 @@ Public Class CaptureTests
         Assert.Equal("My_Window_1", TestEnvironment.CallPrivate(shot, "ReplaceSubst", "[Top Object Name]"))
     End Sub
 
+    <Fact>
+    Public Sub SelectionHooks_SeeAButtonReleasedOverAnotherClientsWindow_AndPrintScreenTakesTheCapture()
+        Dim display As IntPtr = X11.XOpenDisplay(IntPtr.Zero)
+        Dim clicks As New List(Of MouseEventArgs)
+        Try
+            Using listener As New MouseKeyboardActivityMonitor.MouseHookListener(New MouseKeyboardActivityMonitor.WinApi.GlobalHooker())
+                AddHandler listener.MouseClick, Sub(sender, e) clicks.Add(e)
+                listener.Enabled = True
+                X11.CreateWindow(display, X11.XDefaultRootWindow(display), New Rectangle(900, 700, 200, 150))
+                X11.XSync(display, False)
+                TestEnvironment.Pump(200)
+                X11.Click(New Point(1000, 760))
+                TestEnvironment.Pump(300)
+            End Using
+        Finally
+            X11.XCloseDisplay(display)
+        End Try
+        Dim click As MouseEventArgs = Assert.Single(clicks)
+        Assert.Equal(MouseButtons.Left, click.Button)
+        Assert.Equal(New Point(1000, 760), click.Location)
+
+        Dim selection As New frmCaptureWindowSelection With {.StartPosition = FormStartPosition.Manual, .Location = New Point(800, 100)}
+        Try
+            selection.Show()
+            TestEnvironment.Pump(200)
+            X11.PressKeys(&HFF61)
+            TestEnvironment.Pump(500)
+            Assert.True(selection.StartCapture)
+        Finally
+            selection.Dismiss()
+        End Try
+    End Sub
+
 End Class

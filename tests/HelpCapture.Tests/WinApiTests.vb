@@ -120,4 +120,31 @@ Public Class WinApiTests
         End Using
     End Sub
 
+    ''' <summary>A form that records the ids of the WM_HOTKEY messages it gets.</summary>
+    Private Class HotkeyTarget
+        Inherits Form
+        Public ReadOnly Ids As New List(Of Integer)
+        Protected Overrides Sub WndProc(ByRef m As Message)
+            If m.Msg = &H312 Then Ids.Add(m.WParam.ToInt32())
+            MyBase.WndProc(m)
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub HotkeyPressedThroughTheXServer_ReachesTheRegisteringForm_UntilUnregistered()
+        Const XK_Control_L As Integer = &HFFE3, XK_F11 As Integer = &HFFC8
+        Using frm As New HotkeyTarget
+            Assert.True(User32.RegisterHotkey(frm.Handle, 42, 2, Keys.F11))
+            X11.PressKeys(XK_Control_L, XK_F11)
+            X11.PressKeys(XK_F11)
+            TestEnvironment.Pump(300)
+            Assert.Equal({42}, frm.Ids)
+
+            User32.UnregisterHotkey(frm.Handle.ToInt32(), 42)
+            X11.PressKeys(XK_Control_L, XK_F11)
+            TestEnvironment.Pump(300)
+            Assert.Equal({42}, frm.Ids)
+        End Using
+    End Sub
+
 End Class

@@ -2,7 +2,7 @@ Imports System.Runtime.InteropServices
 
 ''' <summary>
 ''' Plain Xlib calls for the tests: windows of another X client, made on a display connection of
-''' their own.
+''' their own, and keys and buttons pressed through the X server (XTEST).
 ''' </summary>
 Friend Module X11
 
@@ -15,6 +15,10 @@ Friend Module X11
     Friend Declare Function XSync Lib "libX11.so.6" (ByVal display As IntPtr, ByVal discard As Boolean) As Integer
     Private Declare Function XCreateSimpleWindow Lib "libX11.so.6" (ByVal display As IntPtr, ByVal parent As IntPtr, ByVal x As Integer, ByVal y As Integer,
         ByVal width As Integer, ByVal height As Integer, ByVal borderWidth As Integer, ByVal border As IntPtr, ByVal background As IntPtr) As IntPtr
+    Private Declare Function XKeysymToKeycode Lib "libX11.so.6" (ByVal display As IntPtr, ByVal keysym As IntPtr) As Byte
+    Private Declare Function XTestFakeKeyEvent Lib "libXtst.so.6" (ByVal display As IntPtr, ByVal keycode As Integer, ByVal isPress As Boolean, ByVal delay As IntPtr) As Integer
+    Private Declare Function XTestFakeButtonEvent Lib "libXtst.so.6" (ByVal display As IntPtr, ByVal button As Integer, ByVal isPress As Boolean, ByVal delay As IntPtr) As Integer
+    Private Declare Function XTestFakeMotionEvent Lib "libXtst.so.6" (ByVal display As IntPtr, ByVal screen As Integer, ByVal x As Integer, ByVal y As Integer, ByVal delay As IntPtr) As Integer
     Private Declare Function XChangeProperty Lib "libX11.so.6" (ByVal display As IntPtr, ByVal w As IntPtr, ByVal [property] As IntPtr, ByVal type As IntPtr,
         ByVal format As Integer, ByVal mode As Integer, ByVal data As IntPtr(), ByVal count As Integer) As Integer
 
@@ -29,6 +33,27 @@ Friend Module X11
     Friend Sub SetWmState(display As IntPtr, w As IntPtr)
         Dim wmState As IntPtr = XInternAtom(display, "WM_STATE", False)
         XChangeProperty(display, w, wmState, wmState, 32, 0, {New IntPtr(1), IntPtr.Zero}, 2)
+    End Sub
+
+    ''' <summary>Presses the keys (keysyms) in order and releases them the other way round.</summary>
+    Friend Sub PressKeys(ParamArray keysyms() As Integer)
+        Dim display As IntPtr = XOpenDisplay(IntPtr.Zero)
+        For Each keysym As Integer In keysyms
+            XTestFakeKeyEvent(display, XKeysymToKeycode(display, New IntPtr(keysym)), True, IntPtr.Zero)
+        Next
+        For i As Integer = keysyms.Length - 1 To 0 Step -1
+            XTestFakeKeyEvent(display, XKeysymToKeycode(display, New IntPtr(keysyms(i))), False, IntPtr.Zero)
+        Next
+        XCloseDisplay(display)
+    End Sub
+
+    ''' <summary>Moves the pointer to the screen point and clicks the left button there.</summary>
+    Friend Sub Click(pt As Point)
+        Dim display As IntPtr = XOpenDisplay(IntPtr.Zero)
+        XTestFakeMotionEvent(display, -1, pt.X, pt.Y, IntPtr.Zero)
+        XTestFakeButtonEvent(display, 1, True, IntPtr.Zero)
+        XTestFakeButtonEvent(display, 1, False, IntPtr.Zero)
+        XCloseDisplay(display)
     End Sub
 
 End Module
