@@ -12,12 +12,13 @@ namespace WinApi
     /// A key's X keycode stands for its scan code. A hotkey grabs its key with its modifiers on the
     /// root window, with and without Caps Lock and Num Lock, so that the X server hands the key to
     /// this program whichever window has the focus; each press is sent to the registering window
-    /// as WM_HOTKEY on that window's thread.
+    /// as WM_HOTKEY on that window's thread. As on Windows, a key that another hotkey or another
+    /// program holds cannot be registered, and a window's hotkeys go with the window.
     /// </summary>
     internal static class Keyboard
     {
         const string LibX11 = "libX11.so.6";
-        const int KeyPress = 2, GrabModeAsync = 1, WM_HOTKEY = 0x312;
+        const int KeyPress = 2, GrabModeAsync = 1, BadAccess = 10, WM_HOTKEY = 0x312;
         const int MOD_ALT = 1, MOD_CONTROL = 2, MOD_SHIFT = 4, MOD_WIN = 8;
         const uint ShiftMask = 1, LockMask = 2, ControlMask = 4, Mod1Mask = 8, Mod2Mask = 0x10, Mod4Mask = 0x40;
         static readonly uint[] locks = { 0, LockMask, Mod2Mask, LockMask | Mod2Mask };
@@ -34,6 +35,19 @@ namespace WinApi
             public int same_screen;
         }
 
+        [StructLayout(LayoutKind.Sequential)]
+        struct XErrorEvent
+        {
+            public int type;
+            public IntPtr display, resourceid, serial;
+            public byte error_code, request_code, minor_code;
+        }
+
+        delegate int XErrorHandler(IntPtr display, ref XErrorEvent e);
+
+        [DllImport(LibX11)] static extern IntPtr XSetErrorHandler(XErrorHandler handler);
+        [DllImport(LibX11, EntryPoint = "XSetErrorHandler")] static extern IntPtr XRestoreErrorHandler(IntPtr handler);
+        [DllImport(LibX11)] static extern int XSync(IntPtr display, bool discard);
         [DllImport(LibX11)] static extern byte XKeysymToKeycode(IntPtr display, IntPtr keysym);
         [DllImport(LibX11)] static extern IntPtr XKeycodeToKeysym(IntPtr display, byte keycode, int index);
         [DllImport(LibX11)] static extern int XGrabKey(IntPtr display, int keycode, uint modifiers, IntPtr grabWindow, bool ownerEvents, int pointerMode, int keyboardMode);
@@ -61,6 +75,8 @@ namespace WinApi
 
         static readonly List<Hotkey> hotkeys = new List<Hotkey>();
         static readonly MethodInfo wndProc = typeof(Control).GetMethod("WndProc", BindingFlags.Instance | BindingFlags.NonPublic, null, new[] { typeof(Message).MakeByRefType() }, null);
+        static readonly XErrorHandler onGrabError = OnGrabError;
+        static bool grabRefused;
         static Thread listener;
 
         static int KeysymOf(int vk)
@@ -112,10 +128,23 @@ namespace WinApi
             if ((fsModifiers & MOD_WIN) != 0) hotkey.modifiers |= Mod4Mask;
             lock (Windows.sync)
             {
+                if (hotkeys.Exists(h => h.keycode == keycode && h.modifiers == hotkey.modifiers)) return false;
+                // Another program's grab of the key is refused with BadAccess, which comes back by XSync.
+                XSync(Windows.Display, false);
+                grabRefused = false;
+                var previous = XSetErrorHandler(onGrabError);
                 foreach (var lockMask in locks)
                     XGrabKey(Windows.Display, keycode, hotkey.modifiers | lockMask, Windows.Desktop, false, GrabModeAsync, GrabModeAsync);
-                XFlush(Windows.Display);
+                XSync(Windows.Display, false);
+                XRestoreErrorHandler(previous);
+                if (grabRefused)
+                {
+                    Ungrab(hotkey);
+                    return false;
+                }
                 hotkeys.Add(hotkey);
+                if (!hotkeys.Exists(h => h.window == window && h != hotkey))
+                    window.HandleDestroyed += (sender, e) => hotkeys.FindAll(h => h.window == window).ForEach(h => Unregister(h.hWnd, h.id));
                 if (listener == null)
                 {
                     listener = new Thread(Listen) { IsBackground = true, Name = "WinApi hotkeys" };
@@ -125,7 +154,7 @@ namespace WinApi
             return true;
         }
 
-        /// <summary>Releases the grab unless another hotkey uses the same key and modifiers.</summary>
+        /// <summary>Releases the hotkey's key grab.</summary>
         public static bool Unregister(IntPtr hWnd, int id)
         {
             lock (Windows.sync)
@@ -133,14 +162,22 @@ namespace WinApi
                 var hotkey = hotkeys.Find(h => h.hWnd == hWnd && h.id == id);
                 if (hotkey == null) return false;
                 hotkeys.Remove(hotkey);
-                if (!hotkeys.Exists(h => h.keycode == hotkey.keycode && h.modifiers == hotkey.modifiers))
-                {
-                    foreach (var lockMask in locks)
-                        XUngrabKey(Windows.Display, hotkey.keycode, hotkey.modifiers | lockMask, Windows.Desktop);
-                    XFlush(Windows.Display);
-                }
+                Ungrab(hotkey);
                 return true;
             }
+        }
+
+        static void Ungrab(Hotkey hotkey)
+        {
+            foreach (var lockMask in locks)
+                XUngrabKey(Windows.Display, hotkey.keycode, hotkey.modifiers | lockMask, Windows.Desktop);
+            XFlush(Windows.Display);
+        }
+
+        static int OnGrabError(IntPtr display, ref XErrorEvent e)
+        {
+            if (e.error_code == BadAccess) grabRefused = true;
+            return 0;
         }
 
         /// <summary>Reads the grabbed key presses from the X connection and posts WM_HOTKEY for each.</summary>

@@ -131,10 +131,11 @@ Public Class WinApiTests
     End Class
 
     <Fact>
-    Public Sub HotkeyPressedThroughTheXServer_ReachesTheRegisteringForm_UntilUnregistered()
+    Public Sub HotkeyPressedThroughTheXServer_ReachesTheRegisteringForm_UntilUnregistered_AndAHeldKeyIsRefused()
         Const XK_Control_L As Integer = &HFFE3, XK_F11 As Integer = &HFFC8
         Using frm As New HotkeyTarget
             Assert.True(User32.RegisterHotkey(frm.Handle, 42, 2, Keys.F11))
+            Assert.False(User32.RegisterHotkey(frm.Handle, 43, 2, Keys.F11))
             X11.PressKeys(XK_Control_L, XK_F11)
             X11.PressKeys(XK_F11)
             TestEnvironment.Pump(300)
@@ -144,6 +145,12 @@ Public Class WinApiTests
             X11.PressKeys(XK_Control_L, XK_F11)
             TestEnvironment.Pump(300)
             Assert.Equal({42}, frm.Ids)
+
+            ' Another program that holds the key refuses it to this one.
+            Dim display As IntPtr = X11.XOpenDisplay(IntPtr.Zero)
+            X11.GrabKey(display, XK_F11, 4)
+            Assert.False(User32.RegisterHotkey(frm.Handle, 42, 2, Keys.F11))
+            X11.XCloseDisplay(display)
         End Using
     End Sub
 

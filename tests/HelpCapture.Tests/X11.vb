@@ -16,6 +16,8 @@ Friend Module X11
     Private Declare Function XCreateSimpleWindow Lib "libX11.so.6" (ByVal display As IntPtr, ByVal parent As IntPtr, ByVal x As Integer, ByVal y As Integer,
         ByVal width As Integer, ByVal height As Integer, ByVal borderWidth As Integer, ByVal border As IntPtr, ByVal background As IntPtr) As IntPtr
     Private Declare Function XKeysymToKeycode Lib "libX11.so.6" (ByVal display As IntPtr, ByVal keysym As IntPtr) As Byte
+    Private Declare Function XGrabKey Lib "libX11.so.6" (ByVal display As IntPtr, ByVal keycode As Integer, ByVal modifiers As Integer, ByVal grabWindow As IntPtr,
+        ByVal ownerEvents As Boolean, ByVal pointerMode As Integer, ByVal keyboardMode As Integer) As Integer
     Private Declare Function XTestFakeKeyEvent Lib "libXtst.so.6" (ByVal display As IntPtr, ByVal keycode As Integer, ByVal isPress As Boolean, ByVal delay As IntPtr) As Integer
     Private Declare Function XTestFakeButtonEvent Lib "libXtst.so.6" (ByVal display As IntPtr, ByVal button As Integer, ByVal isPress As Boolean, ByVal delay As IntPtr) As Integer
     Private Declare Function XTestFakeMotionEvent Lib "libXtst.so.6" (ByVal display As IntPtr, ByVal screen As Integer, ByVal x As Integer, ByVal y As Integer, ByVal delay As IntPtr) As Integer
@@ -33,6 +35,12 @@ Friend Module X11
     Friend Sub SetWmState(display As IntPtr, w As IntPtr)
         Dim wmState As IntPtr = XInternAtom(display, "WM_STATE", False)
         XChangeProperty(display, w, wmState, wmState, 32, 0, {New IntPtr(1), IntPtr.Zero}, 2)
+    End Sub
+
+    ''' <summary>Grabs the key (keysym) with the modifiers (X masks) on the root window, as a hotkey does.</summary>
+    Friend Sub GrabKey(display As IntPtr, keysym As Integer, modifiers As Integer)
+        XGrabKey(display, XKeysymToKeycode(display, New IntPtr(keysym)), modifiers, XDefaultRootWindow(display), False, 1, 1)
+        XSync(display, False)
     End Sub
 
     ''' <summary>Presses the keys (keysyms) in order and releases them the other way round.</summary>
