@@ -52,7 +52,7 @@ Namespace WinApi
         Private mSubscriber As SynchronizationContext
         Private mControlDisplay As IntPtr
         Private mRecordContext As IntPtr
-        Private mIntercept As XRecordInterceptProc          'Kept alive while the X library calls it
+        Private ReadOnly mIntercept As XRecordInterceptProc = AddressOf Intercept   'Kept alive while the X library calls it
         Private mModifiers As Keys                          'Modifier keys held, kept on the subscriber's thread
 
         ''' <summary>
@@ -74,11 +74,9 @@ Namespace WinApi
             XFree(range)
             XSync(mControlDisplay, False)
             mRecordContext = context
-            mIntercept = AddressOf Intercept
-            Dim interceptProc As XRecordInterceptProc = mIntercept
             Dim recorder As New Thread(Sub()
                                            ' Returns once the context is disabled.
-                                           XRecordEnableContext(dataDisplay, context, interceptProc, IntPtr.Zero)
+                                           XRecordEnableContext(dataDisplay, context, mIntercept, IntPtr.Zero)
                                            XCloseDisplay(dataDisplay)
                                        End Sub)
             recorder.IsBackground = True

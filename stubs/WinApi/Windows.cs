@@ -201,10 +201,10 @@ namespace WinApi
         /// </summary>
         public static IntPtr Parent(IntPtr hWnd)
         {
-            IntPtr parent;
+            IntPtr parent, outer = Outer(hWnd);
             if (hWnd == Desktop) return IntPtr.Zero;
-            XChildren(Outer(hWnd), out parent);
-            if (parent != Desktop && HasWmState(Outer(hWnd))) return Desktop;
+            XChildren(outer, out parent);
+            if (parent != Desktop && HasWmState(outer)) return Desktop;
             return parent == IntPtr.Zero || parent == Desktop ? parent : HandleOf(parent);
         }
 

@@ -10,8 +10,8 @@ Friend Module X11
     Friend Declare Function XCloseDisplay Lib "libX11.so.6" (ByVal display As IntPtr) As Integer
     Friend Declare Function XDefaultRootWindow Lib "libX11.so.6" (ByVal display As IntPtr) As IntPtr
     Friend Declare Function XStoreName Lib "libX11.so.6" (ByVal display As IntPtr, ByVal w As IntPtr, ByVal name As String) As Integer
-    Friend Declare Function XInternAtom Lib "libX11.so.6" (ByVal display As IntPtr, ByVal name As String, ByVal onlyIfExists As Boolean) As IntPtr
-    Friend Declare Function XMapWindow Lib "libX11.so.6" (ByVal display As IntPtr, ByVal w As IntPtr) As Integer
+    Private Declare Function XInternAtom Lib "libX11.so.6" (ByVal display As IntPtr, ByVal name As String, ByVal onlyIfExists As Boolean) As IntPtr
+    Private Declare Function XMapWindow Lib "libX11.so.6" (ByVal display As IntPtr, ByVal w As IntPtr) As Integer
     Friend Declare Function XSync Lib "libX11.so.6" (ByVal display As IntPtr, ByVal discard As Boolean) As Integer
     Private Declare Function XCreateSimpleWindow Lib "libX11.so.6" (ByVal display As IntPtr, ByVal parent As IntPtr, ByVal x As Integer, ByVal y As Integer,
         ByVal width As Integer, ByVal height As Integer, ByVal borderWidth As Integer, ByVal border As IntPtr, ByVal background As IntPtr) As IntPtr
