@@ -57,7 +57,9 @@ Namespace WinApi
 
         ''' <summary>
         ''' Starts passing the releases to Callback. The recording runs on a thread of its own, with
-        ''' a data connection to the X server that only it uses.
+        ''' a data connection to the X server that only it uses. A recording left running ends when
+        ''' the process exits, as a hook does on Windows: Mono cannot stop a thread that waits in
+        ''' the X library, and would wait for it forever.
         ''' </summary>
         Friend Sub Subscribe(ByVal Callback As Action(Of Message))
             mCallback = Callback
@@ -81,16 +83,22 @@ Namespace WinApi
                                        End Sub)
             recorder.IsBackground = True
             recorder.Start()
+            AddHandler AppDomain.CurrentDomain.ProcessExit, AddressOf OnProcessExit
         End Sub
 
         ''' <summary>Stops passing messages and ends the recording.</summary>
         Friend Sub Unsubscribe()
             mCallback = Nothing
             If mRecordContext = IntPtr.Zero Then Return
+            RemoveHandler AppDomain.CurrentDomain.ProcessExit, AddressOf OnProcessExit
             XRecordDisableContext(mControlDisplay, mRecordContext)
             XRecordFreeContext(mControlDisplay, mRecordContext)
             XCloseDisplay(mControlDisplay)
             mRecordContext = IntPtr.Zero
+        End Sub
+
+        Private Sub OnProcessExit(ByVal sender As Object, ByVal e As EventArgs)
+            Unsubscribe()
         End Sub
 
         ''' <summary>
