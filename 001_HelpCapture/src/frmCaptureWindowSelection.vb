@@ -99,7 +99,9 @@ Friend Class frmCaptureWindowSelection
         mfrmBorder = Nothing
         ' The caller checks StartCapture to tell a capture from a cancel.
         mStartCapture = True
-        Me.Visible = False
+        ' Closed, not only hidden: Mono gives the forms that this modal dialog disabled their
+        ' input back only when it closes, and the tray form cannot close while disabled.
+        Me.Close()
 
 
     End Sub

@@ -196,16 +196,25 @@ Public Class CaptureTests
         Assert.Equal(MouseButtons.Left, click.Button)
         Assert.Equal(New Point(1000, 760), click.Location)
 
+        ' As a dialog over another open form, as over the tray form: PrintScreen takes the capture
+        ' and gives that form its input back, or it could not close afterwards (Exit). A second
+        ' tick ends a dialog that the key did not end.
         Dim selection As New frmCaptureWindowSelection With {.StartPosition = FormStartPosition.Manual, .Location = New Point(800, 100)}
-        Try
-            selection.Show()
-            TestEnvironment.Pump(200)
-            X11.PressKeys(&HFF61)
-            TestEnvironment.Pump(500)
-            Assert.True(selection.StartCapture)
-        Finally
-            selection.Dismiss()
-        End Try
+        Dim ticks As Integer
+        Using other As Form = ShowTargetForm(Color.White, New Rectangle(100, 100, 50, 50)), press As New Timer With {.Interval = 500}
+            AddHandler press.Tick, Sub()
+                                       ticks += 1
+                                       If ticks = 1 Then X11.PressKeys(&HFF61) Else selection.Close()
+                                   End Sub
+            AddHandler selection.Shown, Sub() press.Start()
+            Try
+                selection.ShowDialog()
+                Assert.True(selection.StartCapture)
+                Assert.True(other.Enabled)
+            Finally
+                selection.Dismiss()
+            End Try
+        End Using
     End Sub
 
 End Class
