@@ -103,7 +103,7 @@ namespace CaptureViewer {
                 // If it doesn't exist, create a sub key of "SOFTWARE":
                 if (key == null) {
                     RegistryKey SoftKey = Registry.CurrentUser.OpenSubKey("SOFTWARE", true);
-                    SoftKey.CreateSubKey(AppName);
+                    SoftKey.CreateSubKey(AppName).Close();
                     SoftKey.Close();
                     // Open the subkey just created:
                     key = Registry.CurrentUser.OpenSubKey("Software\\" + AppName, true);
@@ -113,11 +113,13 @@ namespace CaptureViewer {
                 // against "Maximized".
                 key.SetValue("WindowState", WindowState);
                 // When maximized, DesktopBounds holds the maximized rectangle, but RestorePosition
-                // ignores it in that case.
-                key.SetValue("X", DesktopBounds.X);
-                key.SetValue("Y", DesktopBounds.Y);
-                key.SetValue("Height", DesktopBounds.Height);
-                key.SetValue("Width", DesktopBounds.Width);
+                // ignores it in that case. A minimized window's bounds lie off screen, so its
+                // normal bounds are stored instead.
+                System.Drawing.Rectangle bounds = WindowState == FormWindowState.Minimized ? RestoreBounds : DesktopBounds;
+                key.SetValue("X", bounds.X);
+                key.SetValue("Y", bounds.Y);
+                key.SetValue("Height", bounds.Height);
+                key.SetValue("Width", bounds.Width);
                 key.Close();
             } catch { }
         }
@@ -134,6 +136,7 @@ namespace CaptureViewer {
                 // position.
                 if (key.GetValue("WindowState").ToString() == "Maximized") {
                     WindowState = FormWindowState.Maximized;
+                    key.Close();
                     return;
                 }
 
