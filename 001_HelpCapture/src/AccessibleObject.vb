@@ -847,14 +847,17 @@ Friend Class AccessibleObject
 
         ' While the first-name search is active, an element lying within SourceRectangle ends the
         ' search here. Initialize then returns False without reading children or writing XML.
+        ' Otherwise the search goes on in the children, built here only when SkipChildren keeps
+        ' the call below from building them. A simple child found by point (rObject not 0) is read
+        ' through its parent, so it has no children of its own to build.
         If GlobalVars.GetOnlyNameOfFirstAccessibleObject Then
             If AccessibleObjectIsOnTop(Me) Then GoTo ReleaseObject
-            GetChildren()
+            If SkipChildren And rObject = 0 Then GetChildren()
         End If
-        Selected = IsSelected(0)
+        Selected = IsSelected(rObject)
         ' Stored before the GetChildren call below, which hands this writer to every child.
         moXmlWriter = roXMLWriter
-        If (Not SkipChildren) Then GetChildren()
+        If (Not SkipChildren) And rObject = 0 Then GetChildren()
         If mhWnd.ToInt32 = 0 Then
             ' Fills in the window handle for elements found by point or through a parent, so
             ' CreateXMLFragment can attach window details.
@@ -909,13 +912,16 @@ ReleaseObject:
             End If
         Else
             ' accChild is tried first for each index from 1 to rc. As soon as one index yields no
-            ' object, the code switches to AccessibleChildren, which enumerates the children again
-            ' from the start.
+            ' object, the code switches to AccessibleChildren, which enumerates the children from
+            ' that index on.
             For varChild = 1 To rc
                 bIsInvisible = False
                 loAccessibleObject = Nothing
                 loAccessibleObject = GetChild(mobjAccessibleObject, varChild)
-                If IsNothing(loAccessibleObject) Then GoTo ReadAccessibleChildren
+                If IsNothing(loAccessibleObject) Then
+                    idxChild = varChild - 1
+                    GoTo ReadAccessibleChildren
+                End If
 
                 bIsInvisible = GetState(0, loAccessibleObject) And CInt(AccessibleStates.Invisible)
                 If Not bIsInvisible Then
@@ -945,9 +951,10 @@ ReleaseObject:
 ReadAccessibleChildren:
             ReDim aChildObjects(rc - 1)
             rChildrenReturned = 0
-            ' idxChild is never assigned, so enumeration starts at child index 0. Each returned
-            ' entry is either an Integer child id or an IAccessible.
-            ret = oleacc.AccessibleChildren(mobjAccessibleObject, idxChild, rc, aChildObjects, rChildrenReturned)
+            ' idxChild is the 0-based index of the first child accChild gave no object for, so the
+            ' children added above are not enumerated again. Each returned entry is either an
+            ' Integer child id or an IAccessible.
+            ret = oleacc.AccessibleChildren(mobjAccessibleObject, idxChild, rc - idxChild, aChildObjects, rChildrenReturned)
             For varChild = 0 To rChildrenReturned - 1
                 bIsInvisible = False
                 loAccessibleObject = Nothing
@@ -1224,8 +1231,11 @@ CleanUp:
             aoAccessibleObject = Nothing
             aoAccessibleObject = GetChild(AccObject, varChild)
             ' A child without its own interface switches to AccessibleChildren, which enumerates
-            ' again from index 0.
-            If TypeName(aoAccessibleObject) <> "IAccessible" Then GoTo ReadAccessibleChildren
+            ' from that child on, so the children counted above are not counted again.
+            If TypeName(aoAccessibleObject) <> "IAccessible" Then
+                idxChild = varChild - 1
+                GoTo ReadAccessibleChildren
+            End If
 
             bIsInvisible = GetState(0, aoAccessibleObject) And CInt(AccessibleStates.Invisible)
             If Not bIsInvisible Then
@@ -1249,7 +1259,7 @@ CleanUp:
 ReadAccessibleChildren:
         ReDim aChildObjects(rc - 1)
         rChildrenReturned = 0
-        ret = oleacc.AccessibleChildren(AccObject, idxChild, rc, aChildObjects, rChildrenReturned)
+        ret = oleacc.AccessibleChildren(AccObject, idxChild, rc - idxChild, aChildObjects, rChildrenReturned)
         For varChild = 0 To rChildrenReturned - 1
             aoAccessibleObject = Nothing
             If TypeName(aChildObjects(varChild)) = "Integer" Then

@@ -115,9 +115,9 @@ Friend Class AppSettings
         End Get
         Set(ByVal value As String)
             _projectOptionsFile = value
-            ' Setting the path reopens the project options at once, so the next ProjectOptions
-            ' read reflects the new file and not the cached one.
-            _projectOptions = ConfigManager.Options.Open(_projectOptionsFile)
+            ' Setting the path drops the cached project options, so the next ProjectOptions read
+            ' opens the new file, or shares Options when it is the user options file.
+            _projectOptions = Nothing
         End Set
     End Property
 

@@ -91,11 +91,14 @@ Friend Class CMailToProtocol
     If Len(mstrAddrBCC) > 0 Then
       strOut = strOut & "BCC=" & mstrAddrBCC & "&"
     End If
-    ' CDO has already run, so only the fallback sees these encoded fields. Only CR LF pairs and
-    ' spaces are encoded; every other character goes into the URL as given.
+    ' CDO has already run, so only the fallback sees these encoded fields. Percent signs,
+    ' ampersands and hashes are encoded first, then CR LF pairs and spaces; every other character
+    ' goes into the URL as given.
+    mstrSubject = Replace(Replace(Replace(mstrSubject, "%", "%25"), "&", "%26"), "#", "%23")
     mstrSubject = Replace(mstrSubject, vbCrLf, "%0d%0a")
     mstrSubject = Replace(mstrSubject, " ", "%20")
     strOut = strOut & "Subject=" & mstrSubject & "&"
+    mstrBodyText = Replace(Replace(Replace(mstrBodyText, "%", "%25"), "&", "%26"), "#", "%23")
     mstrBodyText = Replace(mstrBodyText, vbCrLf, "%0d%0a")
     mstrBodyText = Replace(mstrBodyText, " ", "%20")
     strOut = strOut & "Body=" & mstrBodyText
@@ -117,7 +120,8 @@ Friend Class CMailToProtocol
     ' strIn, strProb and strDir are never assigned, so ShellExecute gets Nothing for the verb,
     ' parameters and directory.
     iParmPos = ShellExecute(0, strIn, strOut, strProb, strDir, 1)
-    If iParmPos < 42 Then
+    ' ShellExecute reports success with a value above 32.
+    If iParmPos <= 32 Then
       Return False
     End If
     Return True

@@ -65,7 +65,12 @@ Public Module ScreenshotHelper
 
         hWnd = User32.GetForegroundWindow
         iHwnd = CInt(hWnd)
-        r = User32.GetWindowRectangle(hWnd)
+        ' Sized as the DC that CaptureWindow picks for Client, as in CaptureWindowByHwnd.
+        If Client Then
+            r = User32.GetClientRectangle(hWnd)
+        Else
+            r = User32.GetWindowRectangle(hWnd)
+        End If
 
         Return CaptureWindow(iHwnd, Client, 0, 0, r.Width, r.Height)
     End Function
@@ -113,7 +118,9 @@ Public Module ScreenshotHelper
         ' If the return is zero then fail
         If hBmp.ToInt32 = 0 Then
             ' Callers must check for Nothing, which is returned when the compatible bitmap could
-            ' not be created.
+            ' not be created. Both DCs are given back first.
+            GDI32.DeleteDC(hDCMemory)
+            User32.ReleaseDC(hWndSrc, hDCSrc)
             Return Nothing
         End If
 
@@ -211,8 +218,10 @@ Public Module ScreenshotHelper
 
         ' Restore the palette to the memory device
         If (HasPaletteScrn And (PaletteSizeScrn = 256)) Then
-            ' The previous palette is selected back before the memory DC is deleted.
+            ' The previous palette is selected back before the memory DC is deleted, and the
+            ' palette made above is deleted.
             hPal = GDI32.SelectPalette(hDCMemory, hPalOld, 0)
+            GDI32.DeleteObject(hPal)
         End If
 
         ' Clean up.
@@ -235,9 +244,11 @@ Public Module ScreenshotHelper
                 P = GetCursor(XCursor, YCursor)
                 If P IsNot Nothing Then
                     ' GetCursor returns the cursor's top-left in screen terms, and subtracting the
-                    ' source origin turns it into bitmap coordinates. A cursor at (500,300) with
-                    ' LeftSrc 400 and TopSrc 200 is drawn at (100,100).
-                    Dim Pos As Rectangle = New Rectangle(XCursor - LeftSrc, YCursor - TopSrc, P.Width, P.Height)
+                    ' screen origin of the source (the window's or client area's origin plus
+                    ' LeftSrc, TopSrc) turns it into bitmap coordinates. A cursor at (500,300) in a
+                    ' window at (300,100) with LeftSrc 100 and TopSrc 100 is drawn at (100,100).
+                    Dim rcSrc As Rectangle = If(Client, User32.GetClientRectangle(hWndSrc), User32.GetWindowRectangle(hWndSrc))
+                    Dim Pos As Rectangle = New Rectangle(XCursor - rcSrc.Left - LeftSrc, YCursor - rcSrc.Top - TopSrc, P.Width, P.Height)
                     Using g As Graphics = Graphics.FromImage(b)
                         g.DrawImage(P, Pos)
                         g.Flush()
@@ -339,9 +350,10 @@ Public Module ScreenshotHelper
                         ' GDI+.
                         If XCursor + P.Width - area.Left > 0 AndAlso YCursor + P.Height - area.Top > 0 Then
                             Dim Pos As Rectangle = New Rectangle(XCursor - area.Left, YCursor - area.Top, P.Width, P.Height)
-                            Dim g As Graphics = Graphics.FromImage(screenshot)
-                            g.DrawImage(P, Pos)
-                            g.Flush()
+                            Using g As Graphics = Graphics.FromImage(screenshot)
+                                g.DrawImage(P, Pos)
+                                g.Flush()
+                            End Using
                         End If
                         P.Dispose()
                     End If
@@ -352,7 +364,9 @@ Public Module ScreenshotHelper
                 End Try
             End If
         Catch ex As Exception
-
+            ' A failed copy, for example while the workstation is locked, gives Nothing and not
+            ' the blank bitmap.
+            screenshot = Nothing
         End Try
 
         Return screenshot

@@ -135,7 +135,6 @@ Public Class CustomListView
             Exit Sub
         End If
 
-        MyBase.OnDragEnter(e)
         Dim str As String
         str = CType(e.Data.GetData(REORDER.GetType), String)
         If str.CompareTo(REORDER) = 0 Then

@@ -49,11 +49,11 @@ Class MenuItem
             uMenuInfo.cch = 256
             ' The buffer is preallocated to cch characters so the API has room to write the text.
             uMenuInfo.dwTypedata = Space(uMenuInfo.cch)
-            ' True means mMenuItemIndex is a zero-based position, not a command ID.
-            Call User32.GetMenuItemInfo(mParentMenuHandle, mMenuItemIndex, True, uMenuInfo)
-
-            If Len(uMenuInfo.dwTypedata) > 0 Then
-                stRetValue = uMenuInfo.dwTypedata
+            ' True means mMenuItemIndex is a zero-based position, not a command ID. On success
+            ' cch holds the length of the text, 0 for an item without text; a failed call leaves
+            ' the buffer as it was, so nothing of it is used.
+            If User32.GetMenuItemInfo(mParentMenuHandle, mMenuItemIndex, True, uMenuInfo) Then
+                stRetValue = Left(uMenuInfo.dwTypedata, uMenuInfo.cch)
             End If
         Catch ex As Exception
 

@@ -369,6 +369,7 @@ Friend Class Screenshot
                 Shell(strImageEditor, AppWinStyle.NormalFocus)
             End If
         End If
+        mblnOK = Not GlobalVars.ErrorOccured
 
 fim:
         If Not IsNothing(mfrmProgress) Then
@@ -383,6 +384,7 @@ fim:
             mobjImage = Nothing
         End If
         GC.Collect()
+        Return mblnOK
     End Function
 
     ''' <summary>
@@ -397,6 +399,8 @@ fim:
         Dim mByte As [Byte]() = System.Text.Encoding.Unicode.GetBytes(strCommand)
         EditorStream.Write(mByte, 0, mByte.Length)
         EditorStream.Flush()
+        EditorStream.Close()
+        EditorClient.Close()
     End Sub
 
     ''' <summary>
@@ -435,6 +439,10 @@ fim:
                 ' 42.
                 newHeight = CType(CType(mobjImage.Height, Single) * (.Resize / 100), Integer)
                 newWidth = CType(CType(mobjImage.Width, Single) * (.Resize / 100), Integer)
+            Else
+                ' Resize 0 keeps the full size, to which the caps below still apply.
+                newHeight = mobjImage.Height
+                newWidth = mobjImage.Width
             End If
 
             If .MaximumHeight > 0 Then
@@ -455,7 +463,7 @@ fim:
             End If
 
             ' The reported percentage comes from heights only and is rounded to the nearest
-            ' integer. It stays 0 when no resize happens.
+            ' integer.
             If newHeight > 0 Then PercentResize = CType(newHeight / mobjImage.Height * 100, Integer)
         End With
 
@@ -480,6 +488,7 @@ fim:
             Else
                 newImage = New Bitmap(mobjImage, newWidth, newHeight)
             End If
+            mobjImage.Dispose()
             mobjImage = newImage
             newImage = Nothing
         End If
@@ -642,7 +651,7 @@ fim:
 
         strFileContent = ConvertMemoryStreamToString(streamOutput)
         ' a replace by href must be done faster 5 to 8 times in a 200 Kbytes file
-        strFileContent = Regex.Replace(strFileContent, "%ImageFullName%", HttpUtility.HtmlEncode(mstrImageFullName), RegexOptions.Singleline)
+        strFileContent = Regex.Replace(strFileContent, "%ImageFullName%", HttpUtility.HtmlEncode(mstrImageFullName).Replace("$", "$$"), RegexOptions.Singleline)
         ' cleanup invalid chars &#x0a; &#x84;
         strFileContent = Regex.Replace(strFileContent, "&#x(0?[0-8B-F]|1[0-9A-F]|7F);", "")
 
@@ -659,9 +668,8 @@ fim:
         strDestinationFile = System.IO.Path.Combine(AppSettings.AppDataFolder, "capture2tree.xsl")
         strcaptureviewerfile = System.IO.Path.Combine(AppSettings.AppPath, "tree2html.xsl")
 
-        ' With neither stylesheet present, the raw capture XML is written under the exact chosen
-        ' name.
-        If Not File.Exists(strsourceFile) And Not File.Exists(strDestinationFile) Then
+        ' Without the first stylesheet, the raw capture XML is written under the exact chosen name.
+        If Not File.Exists(strsourceFile) Then
             ' only for tests
             File.WriteAllBytes(mstrTextFullName, streamOutput.ToArray)
         Else
@@ -749,8 +757,9 @@ fim:
                 End If
             End If
 
-            ' This is the file actually written, and its name can differ from mstrTextFullName.
+            ' The file actually written, with .htm or .xml; the editor is given this name.
             File.WriteAllBytes(strFileNameWithoutExtension, outputStream.ToArray)
+            mstrTextFullName = strFileNameWithoutExtension
             If AppSettings.CaptureAction_Session = AppSettings.CaptureActionKind.hccakDragDropCapturedItems Then
                 strcaptureviewerStart = Path.Combine(AppSettings.AppPath, "captureviewer.exe")
                 If File.Exists(strcaptureviewerStart) Then
@@ -1154,12 +1163,14 @@ fim:
     Private Function ReplaceSubst(ByVal filename As String) As String
         ' [Top Object Name]
         If InStr(filename, "[Top Object Name]", CompareMethod.Text) > 0 Then
-            filename = Replace(filename, "[Top Object Name]", RemoveInvalidCharsFromFilename(TopObjectName, True), , , CompareMethod.Binary)
-        ElseIf InStr(filename, "[YYYYMMDD]", CompareMethod.Text) > 0 Then
-            filename = Replace(filename, "[YYYYMMDD]", Format(Now, "yyyyMMdd"), , , CompareMethod.Binary)
-        ElseIf InStr(filename, "[hhmmss]", CompareMethod.Text) > 0 Then
+            filename = Replace(filename, "[Top Object Name]", RemoveInvalidCharsFromFilename(TopObjectName, True), , , CompareMethod.Text)
+        End If
+        If InStr(filename, "[YYYYMMDD]", CompareMethod.Text) > 0 Then
+            filename = Replace(filename, "[YYYYMMDD]", Format(Now, "yyyyMMdd"), , , CompareMethod.Text)
+        End If
+        If InStr(filename, "[hhmmss]", CompareMethod.Text) > 0 Then
             ' "hh" is a 12-hour clock, so 01 and 13 o'clock both produce "01".
-            filename = Replace(filename, "[hhmmss]", Format(Now, "hhmmss"), , , CompareMethod.Binary)
+            filename = Replace(filename, "[hhmmss]", Format(Now, "hhmmss"), , , CompareMethod.Text)
         End If
 
         ReplaceSubst = filename

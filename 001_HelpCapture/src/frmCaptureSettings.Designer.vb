@@ -407,7 +407,7 @@ Partial Class frmCaptureSettings
 		'
 		Me.cmdHelp.BackColor = System.Drawing.SystemColors.Control
 		Me.cmdHelp.Cursor = System.Windows.Forms.Cursors.Default
-		Me.cmdHelp.DialogResult = System.Windows.Forms.DialogResult.Cancel
+		Me.cmdHelp.DialogResult = System.Windows.Forms.DialogResult.None
 		Me.cmdHelp.ForeColor = System.Drawing.SystemColors.ControlText
 		Me.SyraLioHelpProvider.SetHelpKeyword(Me.cmdHelp, "HelpCapture_Form_frmCaptureSettings.htm#frmCaptureSettings_cmdHelp")
 		Me.SyraLioHelpProvider.SetHelpNavigator(Me.cmdHelp, System.Windows.Forms.HelpNavigator.Topic)

@@ -75,8 +75,10 @@ Friend Class frmCaptureWindowSelection
 
     Private Sub frmCaptureWindowSelection_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
 
-        ' Stop the timer before closing the border so it is not created again.
+        ' Stop the timer before closing the border so it is not created again, and the hooks,
+        ' so that a cancelled selection leaves no global hook behind.
         tmMouseTracking.Enabled = False
+        UnloadHook()
 
         If Not mfrmBorder Is Nothing Then
             mfrmBorder.Close()

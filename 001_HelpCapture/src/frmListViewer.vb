@@ -18,10 +18,10 @@ Public Class frmListViewer
             MessageBox.Show(ex.ToString)
             Exit Sub
         End Try
-        If doc.DocumentElement.ChildNodes.Count = 0 Then Exit Sub
-        ' Every element anywhere named like the root's first child is a list; each of its children
-        ' becomes one item, added after any existing ones.
-        query = "//" + doc.DocumentElement.FirstChild.LocalName
+        If doc.DocumentElement.SelectSingleNode("*") Is Nothing Then Exit Sub
+        ' Every element anywhere named like the root's first child element is a list; each of its
+        ' children becomes one item, added after any existing ones.
+        query = "//" + doc.DocumentElement.SelectSingleNode("*").LocalName
 
         For Each listnode In doc.SelectNodes(query)
             For Each itemnode In listnode.ChildNodes
@@ -48,7 +48,7 @@ Public Class frmListViewer
             dragStringHtml.Append("<tr><td>")
             Dim itemtext As String = item.Text
             dragString.Append(itemtext)
-            dragStringHtml.Append(itemtext)
+            dragStringHtml.Append(System.Net.WebUtility.HtmlEncode(itemtext))
             dragString.AppendLine()
             dragStringHtml.AppendLine("</td></tr>")
         Next
@@ -73,16 +73,17 @@ Public Class frmListViewer
         Dim suffix As String = "<!--EndFragment--></BODY></HTML>"
 
         builder.Append(headerFull)
-        ' The header ends without a line break, so StartHTML points straight at the DOCTYPE.
-        Dim start As Integer = builder.Length
+        ' The header ends without a line break, so StartHTML points straight at the DOCTYPE. The
+        ' offsets count the bytes of the UTF-8 text that is dragged.
+        Dim start As Integer = Encoding.UTF8.GetByteCount(builder.ToString())
 
         builder.Append(prefix)
-        Dim fragmentStart As Integer = builder.Length
+        Dim fragmentStart As Integer = Encoding.UTF8.GetByteCount(builder.ToString())
         builder.Append(HtmlFragment)
 
-        Dim fragmentEnd As Integer = builder.Length
+        Dim fragmentEnd As Integer = Encoding.UTF8.GetByteCount(builder.ToString())
         builder.Append(suffix)
-        Dim last As Integer = builder.Length
+        Dim last As Integer = Encoding.UTF8.GetByteCount(builder.ToString())
 
         ' Each placeholder and each padded number is eight characters, so replacing one keeps
         ' every offset measured above valid. Placeholders 3 and 4 appear twice and fill both the
@@ -116,17 +117,19 @@ Public Class frmListViewer
             startUp = Registry.CurrentUser.OpenSubKey("Software\\" & StartUpKey, True)
             If startUp Is Nothing Then
                 Soft = Registry.CurrentUser.OpenSubKey("SOFTWARE", True)
-                Soft.CreateSubKey(StartUpKey)
+                Soft.CreateSubKey(StartUpKey).Close()
                 Soft.Close()
                 startUp = Registry.CurrentUser.OpenSubKey("Software\\" & StartUpKey, True)
             End If
 
             If startUp Is Nothing Then Exit Sub
             startUp.SetValue("WindowState", Me.WindowState)
-            startUp.SetValue("X", Me.DesktopBounds.X)
-            startUp.SetValue("Y", Me.DesktopBounds.Y)
-            startUp.SetValue("Height", Me.DesktopBounds.Height)
-            startUp.SetValue("Width", Me.DesktopBounds.Width)
+            ' A minimized window's bounds lie off screen, so its normal bounds are stored instead.
+            Dim rcBounds As Rectangle = If(Me.WindowState = FormWindowState.Minimized, Me.RestoreBounds, Me.DesktopBounds)
+            startUp.SetValue("X", rcBounds.X)
+            startUp.SetValue("Y", rcBounds.Y)
+            startUp.SetValue("Height", rcBounds.Height)
+            startUp.SetValue("Width", rcBounds.Width)
             startUp.Close()
         Catch
             'Do nothing
@@ -146,6 +149,7 @@ Public Class frmListViewer
             ' When maximized only the state is restored.
             If startUp.GetValue("WindowState").ToString = "Maximized" Then
                 Me.WindowState = FormWindowState.Maximized
+                startUp.Close()
                 Exit Sub
             Else
                 ' Missing values fall back to the current bounds; negative positions move to 0 and

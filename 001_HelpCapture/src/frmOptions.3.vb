@@ -102,12 +102,12 @@ Partial Public Class frmOptions
         regkey = Registry.CurrentUser.OpenSubKey("Software\" & appFolder, True)
 
         ' The key is created under HKCU\SOFTWARE and then reopened for writing, because
-        ' CreateSubKey's result is not kept.
+        ' CreateSubKey's result is closed at once.
         If IsNothing(regkey) Then
             ' create application subkey if not exist
             Dim regSoftwareKey As RegistryKey
             regSoftwareKey = Registry.CurrentUser.OpenSubKey("SOFTWARE", True)
-            regSoftwareKey.CreateSubKey(appFolder)
+            regSoftwareKey.CreateSubKey(appFolder).Close()
             regSoftwareKey.Close()
             regkey = Registry.CurrentUser.OpenSubKey("Software\" & appFolder, True)
         End If
@@ -177,7 +177,7 @@ Partial Public Class frmOptions
                 ' create application subkey if not exist
                 Dim regSoftwareKey As RegistryKey
                 regSoftwareKey = Registry.CurrentUser.OpenSubKey("SOFTWARE", True)
-                regSoftwareKey.CreateSubKey(appFolder)
+                regSoftwareKey.CreateSubKey(appFolder).Close()
                 regSoftwareKey.Close()
                 regkey = Registry.CurrentUser.OpenSubKey("Software\" & appFolder, True)
             End If
@@ -888,10 +888,11 @@ Partial Public Class frmOptions
         strBuilder.AppendLine()
         strBuilder.Append(sExtraStringAll.ToString)
         strBuilder.Append(strIndent & "<!--end extra nodes -->")
-        ' Replace user-defined parameters section with generated data block
+        ' Replace user-defined parameters section with generated data block; "$" is doubled so
+        ' that the replacement takes an extra text's "$1" as text, not as a group.
         sNewFileContent = Regex.Replace(sFileContent, _
                                         sRegexRplPattern, _
-                                        strBuilder.ToString, _
+                                        strBuilder.ToString.Replace("$", "$$"), _
                                         RegexOptions.Singleline)
 
         ' The whole template file is rewritten, including the parts outside the markers.

@@ -43,6 +43,8 @@ Friend Class frmProgress
 
         picProgress.Visible = False
         mSystemTimer = New System.Timers.Timer
+        ' Elapsed runs on the form's thread, as AddStep does, and not on a pool thread.
+        mSystemTimer.SynchronizingObject = Me
         mSystemTimer.Interval = 200
         mSystemTimer.Start()
         Return

@@ -85,7 +85,7 @@ Friend Class frmRectangleSelectionBorder
 
                     ' Each branch puts Location at the top-left corner and keeps Width and Height
                     ' non-negative, whichever way the cursor moves from StartPoint.
-                    If e.X >= StartPoint.X And e.Y > StartPoint.Y Then
+                    If e.X >= StartPoint.X And e.Y >= StartPoint.Y Then
                         .Location = StartPoint
                         .Width = e.X - StartPoint.X
                         .Height = e.Y - StartPoint.Y

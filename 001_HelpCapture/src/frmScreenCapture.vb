@@ -193,6 +193,7 @@ Friend Class frmScreenCapture
         UnregHotkeys()
         frmOptionsVar = New frmOptions
         frmOptionsVar.ShowDialog()
+        frmOptionsVar.Dispose()
         ' Options are read again because the dialog may have saved new hotkeys; RegHotkeys then
         ' uses the new values.
         GetHotkeys()
@@ -235,6 +236,8 @@ Friend Class frmScreenCapture
         ' gives key "F10" and modifiers "Ctrl+Shift".
         Dim strKeys As String() = strHotkey.Split(New String() {"+"}, StringSplitOptions.RemoveEmptyEntries)
         hotkey = CType(aHotkeyKind.ConvertFromString(strKeys(strKeys.Length - 1)), Keys)
+        ' A plain key has no modifiers, whatever the hotkey had before.
+        hotkeyModifiers = Keys.None
         If strKeys.Length > 1 Then
             Dim lo As CultureInfo = Thread.CurrentThread.CurrentUICulture
             ' Modifier names are parsed with UI culture 1033 (English, United States), and the

@@ -139,9 +139,12 @@ Public Class CaptureTests
     <InlineData(100, 100, 0, 100, 50, 25)>
     <InlineData(50, 0, 40, 80, 40, 20)>
     <InlineData(100, 120, 150, 120, 60, 30)>
+    <InlineData(0, 100, 0, 100, 50, 25)>
     Public Sub ResizeImage_CapsHeightThenWidthKeepingTheAspect(resize As Integer, maxWidth As Integer, maxHeight As Integer,
                                                                width As Integer, height As Integer, percent As Integer)
         TestEnvironment.ResetSettings()
+        ' An image's own Resize 0 reads as the options' value, so 0 is set there too.
+        AppSettings.ProjectOptions.ImageSizeConfig.Resize = resize
         Dim lCapture As New Capture
         lCapture.Image.Resize = resize
         lCapture.Image.MaximumWidth = maxWidth
@@ -154,7 +157,7 @@ Public Class CaptureTests
     End Sub
 
     <Fact>
-    Public Sub AutomaticNames_TakeNextFreeIndexAndReplaceTheFirstSubstitution()
+    Public Sub AutomaticNames_TakeNextFreeIndexAndReplaceEverySubstitution()
         TestEnvironment.ResetSettings()
         Dim folder As String = NewFolder()
         Dim name As String = Path.Combine(folder, "shot.png")
@@ -170,7 +173,7 @@ Public Class CaptureTests
         AppSettings.AutomaticNameEnabled = False
         Assert.Equal(name, TestEnvironment.CallPrivate(shot, "AddIndex", name))
 
-        Assert.Equal("page_" & Format(Now, "yyyyMMdd") & "_[hhmmss]", TestEnvironment.CallPrivate(shot, "ReplaceSubst", "page_[YYYYMMDD]_[hhmmss]"))
+        Assert.Matches("^page_" & Format(Now, "yyyyMMdd") & "_[0-9]{6}$", CStr(TestEnvironment.CallPrivate(shot, "ReplaceSubst", "page_[YYYYMMDD]_[hhmmss]")))
         GetType(Screenshot).GetField("mTopObjectName", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(shot, "My Window *?/1")
         Assert.Equal("My_Window_1", TestEnvironment.CallPrivate(shot, "ReplaceSubst", "[Top Object Name]"))
     End Sub
@@ -213,6 +216,40 @@ Public Class CaptureTests
                 Assert.True(other.Enabled)
             Finally
                 selection.Dismiss()
+            End Try
+        End Using
+
+        ' A cancelled selection leaves no hook behind: a later PrintScreen takes no capture.
+        Dim cancelled As New frmCaptureWindowSelection With {.StartPosition = FormStartPosition.Manual, .Location = New Point(800, 100)}
+        AddHandler cancelled.Shown, Sub() cancelled.cmdCancel.PerformClick()
+        cancelled.ShowDialog()
+        X11.PressKeys(&HFF61)
+        TestEnvironment.Pump(600)
+        Assert.False(cancelled.StartCapture)
+        cancelled.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' The search for the first object lying within the captured area (the [Top Object Name] of a
+    ''' file name) builds each object's children once and stops at the button.
+    ''' </summary>
+    <Fact>
+    Public Sub FirstObjectNameSearch_BuildsEachChildOnce()
+        Using frm As Form = ShowTargetForm(Color.White, New Rectangle(300, 300, 300, 200))
+            Dim button As New Button With {.Text = "Print", .Bounds = New Rectangle(20, 20, 90, 30)}
+            frm.Controls.Add(button)
+            TestEnvironment.Pump(200)
+            Dim rcArea As Rectangle = button.RectangleToScreen(button.ClientRectangle)
+            rcArea.Inflate(5, 5)
+            Dim ao As New AccessibleObject With {.WindowHandle = frm.Handle, .SourceRectangle = rcArea}
+            GlobalVars.GetOnlyNameOfFirstAccessibleObject = True
+            Try
+                ao.Initialize(Nothing, 0, 0, 0, False, False)
+                Assert.Equal("Print", GlobalVars.NameOfFirstAccessibleObject)
+                Assert.Equal(1, ao.Children.Count)
+            Finally
+                GlobalVars.GetOnlyNameOfFirstAccessibleObject = False
+                GlobalVars.NameOfFirstAccessibleObject = Nothing
             End Try
         End Using
     End Sub

@@ -1,3 +1,7 @@
+Imports System.Linq
+Imports System.Reflection
+Imports System.Text
+Imports System.Text.RegularExpressions
 Imports System.Xml
 
 ''' <summary>
@@ -105,6 +109,26 @@ Public Class DocumentTests
         Assert.Contains("<li>Press Alt+S</li>", html)
         Assert.Contains("<li>client</li>", html)
         Assert.DoesNotContain("Action: Press", html)
+    End Sub
+
+    ''' <summary>
+    ''' frmListViewer lists the children of the first list element, whatever comes before it, and
+    ''' the header of its dragged HTML counts UTF-8 bytes.
+    ''' </summary>
+    <Fact>
+    Public Sub ListViewer_ListsTheFirstList_AndItsHtmlOffsetsCountBytes()
+        Dim strFile As String = Path.Combine(TestEnvironment.TempHome, "list.xml")
+        File.WriteAllText(strFile, "<Lists><!-- captured --><List><Item>Größe €</Item><Item>OK</Item></List></Lists>")
+        Using frm As New frmListViewer
+            frm.InitListViewer(strFile)
+            Assert.Equal({"Größe €", "OK"}, frm.ListViewerControl.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray)
+
+            Dim html As String = CStr(GetType(frmListViewer).GetMethod("ConvertToHtmlFragment", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, {"<td>Größe €</td>"}))
+            Dim bytes() As Byte = Encoding.UTF8.GetBytes(html)
+            Dim offset = Function(name As String) CInt(Regex.Match(html, name & ":\s*(\d+)").Groups(1).Value)
+            Assert.Equal("<td>Größe €</td>", Encoding.UTF8.GetString(bytes, offset("StartFragment"), offset("EndFragment") - offset("StartFragment")))
+            Assert.Equal(bytes.Length, offset("EndHTML"))
+        End Using
     End Sub
 
 End Class

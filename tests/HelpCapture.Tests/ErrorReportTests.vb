@@ -65,8 +65,8 @@ Public Class ErrorReportTests
 
     ''' <summary>
     ''' When CDO cannot send (no recipient), Send falls back to a mailto URL opened by the desktop
-    ''' (xdg-open, here a script that notes the URL): spaces and line breaks encoded, and a URL over
-    ''' 2000 characters cut after its last whole line break.
+    ''' (xdg-open, here a script that notes the URL): spaces, line breaks, percent signs, ampersands
+    ''' and hashes encoded, and a URL over 2000 characters cut after its last whole line break.
     ''' </summary>
     <Fact>
     Public Sub SendFallsBackToMailtoUrlCutAtLastLineBreak()
@@ -78,7 +78,7 @@ Public Class ErrorReportTests
         Dim strPath As String = Environment.GetEnvironmentVariable("PATH")
         Environment.SetEnvironmentVariable("PATH", strBin & ":" & strPath)
         Try
-            Dim objMail As New CMailToProtocol With {.Subject = "Error report"}
+            Dim objMail As New CMailToProtocol With {.Subject = "Error report #1 & 100%"}
             objMail.BodyText = String.Join(vbCrLf, Enumerable.Repeat("line of the report", 150))
             Assert.True(objMail.Send())
             For i As Integer = 1 To 50
@@ -86,7 +86,7 @@ Public Class ErrorReportTests
                 Threading.Thread.Sleep(100)
             Next
             Dim strUrl As String = File.ReadAllText(strOpened)
-            Assert.StartsWith("mailto:?Subject=Error%20report&Body=line%20of%20the%20report%0d%0aline", strUrl)
+            Assert.StartsWith("mailto:?Subject=Error%20report%20%231%20%26%20100%25&Body=line%20of%20the%20report%0d%0aline", strUrl)
             Assert.EndsWith("report%0d%0a...", strUrl)
             Assert.InRange(strUrl.Length, 1980, 2003)
         Finally

@@ -95,6 +95,9 @@ Public Class ObjectModelTests
                         f.txtImageFileFullName.Text = Path.Combine(strRoot, "after.gif")
                         Assert.Equal(2, f.cboImageFormat.SelectedIndex)
                         f.txtShortDescription.Text = "edited"
+                        ' Help leaves the dialog open.
+                        f.cmdHelp.PerformClick()
+                        Assert.Equal(DialogResult.None, f.DialogResult)
                         f.cmdOk.PerformClick()
                     Catch ex As Exception
                         failure = ex

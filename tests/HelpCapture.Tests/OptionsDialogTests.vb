@@ -186,12 +186,14 @@ Public Class OptionsDialogTests
         Dim screen As Object = FormatterServices.GetUninitializedObject(GetType(frmScreenCapture))
         Dim kind As Object = [Enum].Parse(getHotkey.GetParameters()(1).ParameterType, "hchkCaptureImage")
         Dim options = SavedOptions()
+        ' Read into the same key and modifier fields each time, as the tray form's GetHotkeys does
+        ' after each options dialog.
+        Dim args() As Object = {options, kind, Keys.None, Keys.None}
         Using box As New HotkeyControl
-            For Each text As String In {"F10", "Alt+F10", "Ctrl+F10", "Ctrl+Shift+F10", "Ctrl+Shift+Alt+D1", "Shift+Insert"}
+            For Each text As String In {"Alt+F10", "F10", "Ctrl+F10", "Ctrl+Shift+F10", "Ctrl+Shift+Alt+D1", "Shift+Insert"}
                 box.Text = text
                 Assert.Equal(text, box.Text)
                 options.HotkeysConfig.CaptureImage = box.Text
-                Dim args() As Object = {options, kind, Keys.None, Keys.None}
                 getHotkey.Invoke(screen, args)
                 Assert.Equal(box.Hotkey, CType(args(2), Keys))
                 Assert.Equal(box.HotkeyModifiers, CType(args(3), Keys))

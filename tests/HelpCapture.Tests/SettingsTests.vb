@@ -167,6 +167,10 @@ Public Class SettingsTests
         Assert.Equal("Images", user.StoringConfig.ImageFolder)
         Assert.Equal("/usr/bin/gimp", user.EditorsConfig.ImageEditor)
         Assert.Equal("", project.EditorsConfig.ImageEditor)
+
+        ' Back on the user options file, both are one object again, so no save undoes another.
+        AppSettings.ProjectOptionsFile = AppSettings.OptionsFile
+        Assert.Same(AppSettings.Options, AppSettings.ProjectOptions)
         TestEnvironment.ResetSettings()
     End Sub
 End Class

@@ -63,6 +63,20 @@ Public Class WinApiTests
                 Assert.Equal("WinApi Target", wnd.Caption)
                 Assert.Equal(ao.Rectangle, wnd.Rectangle)
                 Assert.Equal(frm.Controls(0).Handle, Assert.Single(wnd.ChildWindows).Handle)
+
+                ' The menu bar goes with the window's details; a separator has no caption.
+                frm.Menu = New MainMenu({New System.Windows.Forms.MenuItem("File", {New System.Windows.Forms.MenuItem("Open"), New System.Windows.Forms.MenuItem("-")})})
+                Dim stream As New MemoryStream
+                Dim writer As New XmlTextWriter(stream, System.Text.Encoding.UTF8)
+                wnd.WindowXmlInfo(writer, False)
+                writer.Flush()
+                Dim doc As New XmlDocument
+                doc.Load(New MemoryStream(stream.ToArray))
+                Dim captions As New List(Of String)
+                For Each item As XmlElement In doc.SelectNodes("/Window/Menu//MenuItem")
+                    captions.Add(item.GetAttribute("Caption"))
+                Next
+                Assert.Equal({"File", "Open", ""}, captions)
             End Using
             ' A child window's generic class is passed over for its top-level window's.
             Assert.Equal(".NET Windows Forms", WindowClassGuesser.guess(frm.Controls(0).Handle, True))
