@@ -60,19 +60,13 @@ Public Module ScreenshotHelper
 
     Public Function CaptureActiveWindow(Optional ByRef Client As Boolean = False) As Drawing.Image
         Dim hWnd As IntPtr
-        Dim r As Rectangle
         Dim iHwnd As Integer
 
         hWnd = User32.GetForegroundWindow
         iHwnd = CInt(hWnd)
-        ' Sized as the DC that CaptureWindow picks for Client, as in CaptureWindowByHwnd.
-        If Client Then
-            r = User32.GetClientRectangle(hWnd)
-        Else
-            r = User32.GetWindowRectangle(hWnd)
-        End If
 
-        Return CaptureWindow(iHwnd, Client, 0, 0, r.Width, r.Height)
+        ' CaptureWindowByHwnd sizes the capture as the DC that CaptureWindow picks for Client.
+        Return CaptureWindowByHwnd(iHwnd, Client)
     End Function
 
     Public Function CaptureWindow(ByVal hWndSrc As Integer, ByVal Client As Boolean, ByVal LeftSrc As Integer, ByVal TopSrc As Integer, ByVal WidthSrc As Integer, ByVal HeightSrc As Integer) As Drawing.Image
