@@ -843,9 +843,8 @@ fim:
         Transform.Load(XslFile, xs, Nothing)
         Transform.Transform(reader, arguments, xw)
 
-        ' Decoding turns escaped output such as "&lt;b&gt;" back into "<b>", so the result is
-        ' spliced into the template as markup.
-        Return HttpUtility.HtmlDecode(output.ToString)
+        ' The stylesheet's elements are already markup; captured text stays escaped.
+        Return output.ToString
 
     End Function
 
