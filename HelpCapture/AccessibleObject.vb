@@ -136,8 +136,7 @@ Friend Class AccessibleObject
         Get
             ' Built fresh on each call from the four position properties. Location uses the same
             ' values but is cached.
-            Dim rect1 As New Rectangle(Left, Top, Width, Height)
-            Return (rect1)
+            Return New Rectangle(Left, Top, Width, Height)
         End Get
     End Property
 
@@ -212,15 +211,15 @@ Friend Class AccessibleObject
         ' Isolates the lowest set bit, because x And -x keeps only the least significant 1. For 20
         ' (binary 10100) this gives 4 and leaves 16. Integer negation is checked in VB, so a
         ' remainder equal to Integer.MinValue throws OverflowException.
-        Dim firstByte As Integer = stateNumber And -stateNumber
-        Dim remainingBits As Integer = stateNumber - firstByte
-        Dim firstByteString As String = StateBitToString(firstByte)
+        Dim lowestBit As Integer = stateNumber And -stateNumber
+        Dim remainingBits As Integer = stateNumber - lowestBit
+        Dim lowestBitText As String = StateBitToString(lowestBit)
         If remainingBits = 0 Then
-            Return firstByteString
+            Return lowestBitText
         Else
             ' The recursion puts the higher bits first. For 20 the result is the text for 16, then
             ' ", ", then the text for 4.
-            Return StateToString(remainingBits) + ", " + firstByteString
+            Return StateToString(remainingBits) + ", " + lowestBitText
         End If
     End Function
 
@@ -465,10 +464,6 @@ Friend Class AccessibleObject
     Private Function GetName(ByVal ChildId As Object) As Object
         Try
             Dim strName As Object = mobjAccessibleObject.accName(ChildId)
-            If Len(strName) > 0 Then
-                strName = CStr(strName)
-            End If
-
             Return strName
 
         Catch comException As COMException
@@ -490,10 +485,6 @@ Friend Class AccessibleObject
     Private Function GetDescription(ByVal ChildId As Object) As Object
         Try
             Dim strDescription As Object = mobjAccessibleObject.accDescription(ChildId)
-            If Len(strDescription) > 0 Then
-                strDescription = CStr(strDescription)
-            End If
-
             Return strDescription
 
         Catch comException As COMException
@@ -512,10 +503,6 @@ Friend Class AccessibleObject
     Private Function GetHelp(ByVal ChildId As Object) As Object
         Try
             Dim strHelp As Object = mobjAccessibleObject.accHelp(ChildId)
-            If Len(strHelp) > 0 Then
-                strHelp = CStr(strHelp)
-            End If
-
             Return strHelp
 
         Catch comException As COMException
@@ -533,7 +520,7 @@ Friend Class AccessibleObject
     '===================================================================================================
     Private Function GetHelpTopic(ByVal ChildId As Object) As Object
         Try
-            Dim strHelpFile As Object, lngHelpTopic As Object
+            Dim strHelpFile As Object
             strHelpFile = mobjAccessibleObject.accHelpTopic(ChildId)
             If Len(strHelpFile) > 0 Then
                 strHelpFile = CStr(strHelpFile)
@@ -550,7 +537,7 @@ Friend Class AccessibleObject
 
     '===================================================================================================
     'GetKeyboardShortcut retrieves the object's shortcut. There are three cases in which an
-    'Accessibility should return a shortcut: there is a shortcut key that executes the AccessibleObject's
+    'AccessibleObject should return a shortcut: there is a shortcut key that executes the AccessibleObject's
     'default action;there is a mnemonic that moves the focus to an AccessibleObject;there is a mnemonic
     'for an AccessibleObject that is part of a menu item hierarchy. CHildId parameter can be
     '0 (CHILDID_SELF) to retrieve the properties of the AccessibleObject itself, or a child ID to
@@ -559,10 +546,6 @@ Friend Class AccessibleObject
     Private Function GetKeyboardShortcut(ByVal ChildId As Object) As Object
         Try
             Dim strKeyBoardShortcut As Object = mobjAccessibleObject.accKeyboardShortcut(ChildId)
-            If Len(strKeyBoardShortcut) > 0 Then
-                strKeyBoardShortcut = CStr(strKeyBoardShortcut)
-            End If
-
             Return strKeyBoardShortcut
 
         Catch comException As COMException
@@ -575,7 +558,7 @@ Friend Class AccessibleObject
     '===================================================================================================
     'GetRole retrieves information describing the role of the specified AccessibleObject. Roles include
     'the general type of AccessibleObject, such as scroll bar, push button, check box, sound, cursor,
-    'or window. CHildId is the variantis either CHILDID_SELF (0) to retrieve information about the
+    'or window. CHildId is the variant and is either CHILDID_SELF (0) to retrieve information about the
     'AccessibleObject itself, or it is a child ID to retrieve information about a child AccessibleObject
     '===================================================================================================
     Private Function GetRole(ByVal ChildId As Object) As Object
@@ -603,15 +586,15 @@ Friend Class AccessibleObject
     'about the AccessibleObject itself, or it is a child ID to retrieve information about a child
     'AccessibleObject
     '===================================================================================================
-    Private Function GetState(ByVal ChildId As Object, Optional ByVal AccessibleObject As Accessibility.IAccessible = Nothing) As Object
+    Private Function GetState(ByVal ChildId As Object, Optional ByVal oAccessible As Accessibility.IAccessible = Nothing) As Object
         ' Lets a child's state be checked through its own interface before a wrapper object is
         ' created for it.
-        If IsNothing(AccessibleObject) Then
-            AccessibleObject = mobjAccessibleObject
+        If IsNothing(oAccessible) Then
+            oAccessible = mobjAccessibleObject
         End If
 
         Try
-            Dim strState As Object = AccessibleObject.accState(ChildId)
+            Dim strState As Object = oAccessible.accState(ChildId)
             If Len(strState) > 0 Then
                 strState = CStr(strState)
             End If
@@ -635,10 +618,6 @@ Friend Class AccessibleObject
     Private Function GetValue(ByVal ChildId As Object) As Object
         Try
             Dim strValue As Object = mobjAccessibleObject.accValue(ChildId)
-            If Len(strValue) > 0 Then
-                strValue = CStr(strValue)
-            End If
-
             Return strValue
 
         Catch comException As COMException
@@ -660,10 +639,6 @@ Friend Class AccessibleObject
     Private Function GetDefaultAction(ByVal ChildId As Object) As Object
         Try
             Dim strDefaultAction As Object = Me.mobjAccessibleObject.accDefaultAction(ChildId)
-            If Len(strDefaultAction) > 0 Then
-                strDefaultAction = CStr(strDefaultAction)
-            End If
-
             Return strDefaultAction
 
         Catch comException As COMException
@@ -690,8 +665,8 @@ Friend Class AccessibleObject
     End Sub
 
     '===================================================================================================
-    'GetParentName retrieves the AccessibleObject's AccessibleObject. All AccessibleObjects have a
-    'AccessibleObject except the desktop window and elements of an AccessibleObjectible menu.
+    'GetParentName retrieves the name of the AccessibleObject's parent. All AccessibleObjects have a
+    'parent except the desktop window and elements of an accessible menu.
     'Get(Parent As IAccessible)
     '===================================================================================================
     Private Function GetParentName(ByVal ChildId As Object) As String
@@ -721,9 +696,9 @@ Friend Class AccessibleObject
 
     End Function
 
-    Private Function GetChild(AccObject As IAccessible, idx As Integer) As Object
+    Private Function GetChild(oParent As IAccessible, idx As Integer) As Object
         Try
-            GetChild = AccObject.accChild(idx)
+            GetChild = oParent.accChild(idx)
         Catch comException As COMException
             Return Nothing
         Catch ex As Exception
@@ -733,7 +708,7 @@ Friend Class AccessibleObject
 
     '================================================================================================
     '// Initialize a new AccessibleObject with the properties of a AccessibleObject located in the
-    '// screen screen point X, Y
+    '// screen point X, Y
     '================================================================================================
     Public Function Initialize(Optional ByRef roXMLWriter As XmlTextWriter = Nothing, _
                             Optional hWnd As Integer = 0, _
@@ -747,22 +722,19 @@ Friend Class AccessibleObject
         ' reference is dropped at the end, so IAccessibleObject is Nothing afterwards and later
         ' work, including CreateXMLFragment, uses only the cached fields.
         Dim rStatus As Integer
-        Dim rObject As Object
-        Dim IID_IDispatch As New Guid("{618736E0-3C3D-11CF-810C-00AA00389B71}")
+        Dim ChildId As Object
+        Dim IID_IAccessible As New Guid("{618736E0-3C3D-11CF-810C-00AA00389B71}")
         Dim loAccessibleObject As Object = Nothing
-        Dim idxChild As Integer
-        Dim varChild As Object = Nothing
-        Dim rhWnd As Integer = 0
         Dim lPoint As Point
-        Dim lngChildId As Integer
+        Dim lngObjectId As Integer
 
-        ' rObject is the child id passed to every Get call. 0 means the element itself. It changes
+        ' ChildId is passed to every Get call. CHILDID_SELF means the element itself. It changes
         ' only when AccessibleObjectFromPoint reports a simple child element, whose properties
         ' must then be read through its parent.
-        rObject = 0
+        ChildId = oleacc.CHILDID_SELF
         lPoint.X = X
         lPoint.Y = Y
-        lngChildId = 0
+        lngObjectId = 0
         ' Only the root resets Level. Children get Level from their parent before Initialize, so
         ' depth counts from 0 at the root.
         If RootObject Then Level = 0
@@ -778,24 +750,24 @@ Friend Class AccessibleObject
                     ' lookup below is used.
                     If (User32.GetWindowRectangle(mhWnd) = SourceRectangle) Or CaptureRectangle Then
                         If CaptureClient Then
-                            ' With CaptureClient, object id -4 is requested instead of
+                            ' With CaptureClient, OBJID_CLIENT is requested instead of
                             ' mAccessibleObjectId. Non-root lookups make the same choice but skip
                             ' the rectangle test.
-                            lngChildId = -4
+                            lngObjectId = oleacc.OBJID_CLIENT
                         Else
-                            lngChildId = mAccessibleObjectId
+                            lngObjectId = mAccessibleObjectId
                         End If
 
-                        rStatus = oleacc.AccessibleObjectFromWindow(mhWnd, lngChildId, IID_IDispatch, mobjAccessibleObject)
+                        rStatus = oleacc.AccessibleObjectFromWindow(mhWnd, lngObjectId, IID_IAccessible, mobjAccessibleObject)
                     End If
                 Else
                     If CaptureClient Then
-                        lngChildId = -4
+                        lngObjectId = oleacc.OBJID_CLIENT
                     Else
-                        lngChildId = mAccessibleObjectId
+                        lngObjectId = mAccessibleObjectId
                     End If
 
-                    rStatus = oleacc.AccessibleObjectFromWindow(mhWnd, lngChildId, IID_IDispatch, mobjAccessibleObject)
+                    rStatus = oleacc.AccessibleObjectFromWindow(mhWnd, lngObjectId, IID_IAccessible, mobjAccessibleObject)
                 End If
             End If
 
@@ -804,7 +776,7 @@ Friend Class AccessibleObject
             If mobjAccessibleObject Is Nothing Then
                 rStatus = oleacc.AccessibleObjectFromPoint(lPoint, mobjAccessibleObject, loAccessibleObject).ToInt32
                 If rStatus = 0 Then
-                    rObject = loAccessibleObject
+                    ChildId = loAccessibleObject
                     ' A root found by point does not count its descendants, and ChildDetected
                     ' reports 0 for it.
                     If RootObject Then mFromPoint = True
@@ -816,25 +788,25 @@ Friend Class AccessibleObject
             GoTo ReleaseObject
         End If
 
-        mName = GetName(rObject)
+        mName = GetName(ChildId)
         ' Len of Nothing is 0, so a missing or empty name becomes "Nameless". The Name attribute
         ' is therefore never empty for elements read here.
         If Len(mName) = 0 Then
             mName = "Nameless"
         End If
-        mDescription = GetDescription(rObject)
-        mHelp = GetHelp(rObject)
-        mHelpTopic = GetHelpTopic(rObject)
-        mKeyboardShortcut = GetKeyboardShortcut(rObject)
-        mRole = GetRole(rObject)
-        mState = GetState(rObject)
-        mValue = GetValue(rObject)
-        mDefaultAction = GetDefaultAction(rObject)
-        ' The parent name is always read for the element itself, even when rObject names a simple
+        mDescription = GetDescription(ChildId)
+        mHelp = GetHelp(ChildId)
+        mHelpTopic = GetHelpTopic(ChildId)
+        mKeyboardShortcut = GetKeyboardShortcut(ChildId)
+        mRole = GetRole(ChildId)
+        mState = GetState(ChildId)
+        mValue = GetValue(ChildId)
+        mDefaultAction = GetDefaultAction(ChildId)
+        ' The parent name is always read for the element itself, even when ChildId names a simple
         ' child.
-        mstrParentName = GetParentName(0)
+        mstrParentName = GetParentName(oleacc.CHILDID_SELF)
 
-        GetLocation(mlngLeft, mlngTop, mlngWidth, mlngHeight, rObject)
+        GetLocation(mlngLeft, mlngTop, mlngWidth, mlngHeight, ChildId)
         If RootObject AndAlso (Not SkipChildren) Then
             If mFromPoint = False Then
                 ' Counting walks the whole visible subtree once before GetChildren builds it, so
@@ -848,16 +820,16 @@ Friend Class AccessibleObject
         ' While the first-name search is active, an element lying within SourceRectangle ends the
         ' search here. Initialize then returns False without reading children or writing XML.
         ' Otherwise the search goes on in the children, built here only when SkipChildren keeps
-        ' the call below from building them. A simple child found by point (rObject not 0) is read
-        ' through its parent, so it has no children of its own to build.
+        ' the call below from building them. A simple child found by point (ChildId not
+        ' CHILDID_SELF) is read through its parent, so it has no children of its own to build.
         If GlobalVars.GetOnlyNameOfFirstAccessibleObject Then
             If AccessibleObjectIsOnTop(Me) Then GoTo ReleaseObject
-            If SkipChildren And rObject = 0 Then GetChildren()
+            If SkipChildren And ChildId = oleacc.CHILDID_SELF Then GetChildren()
         End If
-        Selected = IsSelected(rObject)
+        Selected = IsSelected(ChildId)
         ' Stored before the GetChildren call below, which hands this writer to every child.
         moXmlWriter = roXMLWriter
-        If (Not SkipChildren) And rObject = 0 Then GetChildren()
+        If (Not SkipChildren) And ChildId = oleacc.CHILDID_SELF Then GetChildren()
         If mhWnd.ToInt32 = 0 Then
             ' Fills in the window handle for elements found by point or through a parent, so
             ' CreateXMLFragment can attach window details.
@@ -888,7 +860,6 @@ ReleaseObject:
         Dim aChildObjects() As Object
         Dim idxChild As Integer, varChild As Integer
         Dim loAccessibleObject As IAccessible
-        Dim NewAccessibleObject As AccessibleObject
         Dim bIsInvisible As Boolean
 
         Try
@@ -899,14 +870,14 @@ ReleaseObject:
             rc = 0
         End Try
 
-        ' When there are no accessible children, only role "20" gets a second try through the
+        ' When there are no accessible children, only ROLE_GROUPING gets a second try through the
         ' child windows of the element's window.
         If rc = 0 Then
             '//Check for a frame: Frames are special cases, because, in this instance, role tells us
             '//where the kid is and the framework tells us what it is
             If Not IsNothing(mRole) Then
                 Select Case mRole
-                    Case "20"
+                    Case oleacc.ROLE_GROUPING.ToString
                         GetChildrenFromFrame()
                 End Select
             End If
@@ -923,7 +894,7 @@ ReleaseObject:
                     GoTo ReadAccessibleChildren
                 End If
 
-                bIsInvisible = GetState(0, loAccessibleObject) And CInt(AccessibleStates.Invisible)
+                bIsInvisible = GetState(oleacc.CHILDID_SELF, loAccessibleObject) And CInt(AccessibleStates.Invisible)
                 If Not bIsInvisible Then
                     If SourceRectangle.IsEmpty = False Then
                         bIsInvisible = Not SourceRectangle.IntersectsWith(GetAccessibleObjectRectangle(loAccessibleObject))
@@ -967,7 +938,7 @@ ReadAccessibleChildren:
                 End If
 
                 If Not IsNothing(loAccessibleObject) Then
-                    bIsInvisible = GetState(0, loAccessibleObject) And CInt(AccessibleStates.Invisible)
+                    bIsInvisible = GetState(oleacc.CHILDID_SELF, loAccessibleObject) And CInt(AccessibleStates.Invisible)
                     If Not bIsInvisible Then
                         If SourceRectangle.IsEmpty = False Then
                             bIsInvisible = Not SourceRectangle.IntersectsWith(GetAccessibleObjectRectangle(loAccessibleObject))
@@ -1049,8 +1020,7 @@ CleanUp:
     ''' their COM interface.
     ''' </summary>
     Private Function CreateXMLFragment() As Boolean
-        Dim lcctlOCX As XmlElement
-        Dim NewAccessibleObject As AccessibleObject
+        Dim child As AccessibleObject
         Dim bIsInvisible As Boolean
 
         ' This test is stricter than the one in GetChildren. A child kept because it intersects
@@ -1113,8 +1083,8 @@ CleanUp:
 
         If Not mcolChildren Is Nothing Then
             If mcolChildren.Count > 0 Then
-                For Each NewAccessibleObject In mcolChildren
-                    With NewAccessibleObject
+                For Each child In mcolChildren
+                    With child
                         .CreateXMLFragment()
                     End With
                 Next
@@ -1127,30 +1097,30 @@ CleanUp:
             If mhWnd.ToInt32 > 0 Then
                 WindowInfo = New Window(WindowHandle)
                 With WindowInfo
-                    ' Window details are added only for role "9" elements whose rectangle equals
+                    ' Window details are added only for ROLE_WINDOW elements whose rectangle equals
                     ' the window's rectangle.
-                    bIsInvisible = (Not Role = "9") Or (Not Rectangle = .Rectangle)
+                    bIsInvisible = (Not Role = oleacc.ROLE_WINDOW.ToString) Or (Not Rectangle = .Rectangle)
                     If Not bIsInvisible Then .WindowXmlInfo(XMLWriter, False)
                 End With
             End If
             XMLWriter.WriteEndElement()
         End If
         CreateXMLFragment = True
-        NewAccessibleObject = Nothing
+        child = Nothing
     End Function
 
     ''' <summary>
     ''' Returns the element's screen rectangle. accLocation fills left, top, width and height in
-    ''' that order, which is the order Rectangle's constructor takes despite the local names. On
-    ''' failure the default empty Rectangle at (0, 0) is returned.
+    ''' that order, which is the order Rectangle's constructor takes. On failure the default empty
+    ''' Rectangle at (0, 0) is returned.
     ''' </summary>
     Private Function GetAccessibleObjectRectangle(ByVal oAccessibleObject As Accessibility.IAccessible, _
                                                   Optional ByVal childid As Integer = 0) As Rectangle
-        Dim intTop As Integer, intCenterTop As Integer, intRight As Integer, intBottom As Integer
-        Dim intHeight As Integer, intWidth As Integer
+        Dim intLeft As Integer, intTop As Integer
+        Dim intWidth As Integer, intHeight As Integer
         Try
-            oAccessibleObject.accLocation(intTop, intCenterTop, intHeight, intWidth, childid)
-            GetAccessibleObjectRectangle = New Rectangle(intTop, intCenterTop, intHeight, intWidth)
+            oAccessibleObject.accLocation(intLeft, intTop, intWidth, intHeight, childid)
+            GetAccessibleObjectRectangle = New Rectangle(intLeft, intTop, intWidth, intHeight)
         Catch ex As COMException
 
         Catch ex As Exception
@@ -1209,17 +1179,16 @@ CleanUp:
     ''' ChildDetected. On the AccessibleChildren path, only entries that resolve to an interface are
     ''' counted.
     ''' </summary>
-    Private Function GetChildrenCount(ByRef AccObject As IAccessible) As Integer
+    Private Function GetChildrenCount(ByRef oParent As IAccessible) As Integer
         Dim rc As Integer, rChildrenReturned As Integer, ret As Integer
         Dim aChildObjects() As Object
         Dim idxChild As Integer, varChild As Integer
-        Dim loAccessibleObject As IAccessible
         Dim iTotalChildren As Integer
         Dim bIsInvisible As Boolean, aoAccessibleObject As Object
-        Dim chidren As Integer, child As Integer
+        Dim childCount As Integer
 
         Try
-            rc = AccObject.accChildCount
+            rc = oParent.accChildCount
         Catch comException As COMException
             rc = 0
         Catch ex As Exception
@@ -1229,7 +1198,7 @@ CleanUp:
         For varChild = 1 To rc
             bIsInvisible = False
             aoAccessibleObject = Nothing
-            aoAccessibleObject = GetChild(AccObject, varChild)
+            aoAccessibleObject = GetChild(oParent, varChild)
             ' A child without its own interface switches to AccessibleChildren, which enumerates
             ' from that child on, so the children counted above are not counted again.
             If TypeName(aoAccessibleObject) <> "IAccessible" Then
@@ -1237,7 +1206,7 @@ CleanUp:
                 GoTo ReadAccessibleChildren
             End If
 
-            bIsInvisible = GetState(0, aoAccessibleObject) And CInt(AccessibleStates.Invisible)
+            bIsInvisible = GetState(oleacc.CHILDID_SELF, aoAccessibleObject) And CInt(AccessibleStates.Invisible)
             If Not bIsInvisible Then
                 If SourceRectangle.IsEmpty = False Then
                     bIsInvisible = Not SourceRectangle.IntersectsWith(GetAccessibleObjectRectangle(aoAccessibleObject))
@@ -1247,11 +1216,11 @@ CleanUp:
             If bIsInvisible = False Then
                 iTotalChildren += 1
                 Try
-                    child = GetChildrenCount(aoAccessibleObject)
+                    childCount = GetChildrenCount(aoAccessibleObject)
                 Catch ex As Exception
-                    child = 0
+                    childCount = 0
                 End Try
-                iTotalChildren += child
+                iTotalChildren += childCount
             End If
         Next
         GoTo ReturnCount
@@ -1259,17 +1228,17 @@ CleanUp:
 ReadAccessibleChildren:
         ReDim aChildObjects(rc - 1)
         rChildrenReturned = 0
-        ret = oleacc.AccessibleChildren(AccObject, idxChild, rc - idxChild, aChildObjects, rChildrenReturned)
+        ret = oleacc.AccessibleChildren(oParent, idxChild, rc - idxChild, aChildObjects, rChildrenReturned)
         For varChild = 0 To rChildrenReturned - 1
             aoAccessibleObject = Nothing
             If TypeName(aChildObjects(varChild)) = "Integer" Then
-                aoAccessibleObject = GetChild(AccObject, aChildObjects(varChild))
+                aoAccessibleObject = GetChild(oParent, aChildObjects(varChild))
             ElseIf TypeName(aChildObjects(varChild)) = "IAccessible" Then
                 aoAccessibleObject = aChildObjects(varChild)
             End If
 
             If TypeName(aoAccessibleObject) = "IAccessible" Then
-                bIsInvisible = GetState(0, aoAccessibleObject) And CInt(AccessibleStates.Invisible)
+                bIsInvisible = GetState(oleacc.CHILDID_SELF, aoAccessibleObject) And CInt(AccessibleStates.Invisible)
                 If Not bIsInvisible Then
                     If SourceRectangle.IsEmpty = False Then
                         bIsInvisible = Not SourceRectangle.IntersectsWith(GetAccessibleObjectRectangle(aoAccessibleObject))
@@ -1278,11 +1247,11 @@ ReadAccessibleChildren:
                 If bIsInvisible = False Then
                     iTotalChildren += 1
                     Try
-                        child = GetChildrenCount(aoAccessibleObject)
+                        childCount = GetChildrenCount(aoAccessibleObject)
                     Catch ex As Exception
-                        child = 0
+                        childCount = 0
                     End Try
-                    iTotalChildren += child
+                    iTotalChildren += childCount
                 End If
             End If
         Next
@@ -1298,9 +1267,9 @@ ReturnCount:
         If Not Me.disposedValue Then
             If disposing Then
                 If Not mcolChildren Is Nothing Then
-                    Dim lcctlOCX As AccessibleObject
-                    For Each lcctlOCX In mcolChildren
-                        lcctlOCX.Dispose()
+                    Dim child As AccessibleObject
+                    For Each child In mcolChildren
+                        child.Dispose()
                     Next
                     mcolChildren = Nothing
                 End If

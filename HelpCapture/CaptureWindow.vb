@@ -11,18 +11,15 @@ Public Module ScreenshotHelper
 
     Public Function CaptureScreen() As Drawing.Image
         Dim hWnd As IntPtr
-        Dim ret As Drawing.Image
         Dim iHwnd As Integer
 
         hWnd = User32.GetDesktopWindow
         iHwnd = CInt(hWnd)
 
         ' Width and height come from the primary screen only.
-        ret = CaptureWindow(iHwnd, False, 0, 0, _
+        Return CaptureWindow(iHwnd, False, 0, 0, _
             Screen.PrimaryScreen.Bounds.Width, _
             Screen.PrimaryScreen.Bounds.Height)
-
-        Return ret
     End Function
 
     Public Function CaptureWindowByHwnd(ByRef hWnd As Integer, Optional ByRef Client As Boolean = False) As Drawing.Image
@@ -40,22 +37,14 @@ Public Module ScreenshotHelper
     End Function
 
     Public Function CaptureArea(ByRef hWnd As Integer, ByRef Left As Integer, ByRef Top As Integer, ByRef Width As Integer, ByRef Height As Integer) As Drawing.Image
-        Dim ret As Drawing.Image
-
         ' Client is True here, so Left and Top count from the client area's origin, not from the
         ' window frame.
-        ret = CaptureWindow(hWnd, True, Left, Top, Width, Height)
-
-        Return ret
+        Return CaptureWindow(hWnd, True, Left, Top, Width, Height)
     End Function
 
     Public Function CaptureArea(ByVal hWnd As IntPtr, ByVal rect As Rectangle, Optional ByVal CaptureCursor As Boolean = False) As Bitmap
-        Dim ret As Bitmap
-
         ' Client is False here, so rect counts from the window's outer top-left, frame included.
-        ret = CaptureWindow(hWnd, False, rect.Left, rect.Top, rect.Width, rect.Height, CaptureCursor)
-
-        Return ret
+        Return CaptureWindow(hWnd, False, rect.Left, rect.Top, rect.Width, rect.Height, CaptureCursor)
     End Function
 
     Public Function CaptureActiveWindow(Optional ByRef Client As Boolean = False) As Drawing.Image
@@ -70,10 +59,7 @@ Public Module ScreenshotHelper
     End Function
 
     Public Function CaptureWindow(ByVal hWndSrc As Integer, ByVal Client As Boolean, ByVal LeftSrc As Integer, ByVal TopSrc As Integer, ByVal WidthSrc As Integer, ByVal HeightSrc As Integer) As Drawing.Image
-        Dim hWnd As IntPtr
-        hWnd = New System.IntPtr(hWndSrc)
-
-        Return CaptureWindow(hWnd, Client, LeftSrc, TopSrc, WidthSrc, HeightSrc)
+        Return CaptureWindow(New System.IntPtr(hWndSrc), Client, LeftSrc, TopSrc, WidthSrc, HeightSrc)
     End Function
 
     Public Function CaptureWindow(ByVal hWndSrc As IntPtr, ByVal Client As Boolean, ByVal LeftSrc As Integer, ByVal TopSrc As Integer, ByVal WidthSrc As Integer, ByVal HeightSrc As Integer, Optional ByVal CaptureCursor As Boolean = False) As Drawing.Image
@@ -93,7 +79,7 @@ Public Module ScreenshotHelper
         ' before its first entry is handed to GetSystemPaletteEntries.
         pal = New GDI32.LOGPALETTE
 
-        ' Retreive the DC of the window.
+        ' Retrieve the DC of the window.
         If Client Then
             hDCSrc = User32.GetDC(hWndSrc)
         Else
@@ -204,9 +190,9 @@ Public Module ScreenshotHelper
             ' This will assure close color matches between palette and true color devices.
 
         End If
-        ' &HCC0020 is the SRCCOPY raster operation, which copies source pixels unchanged. Both DCs
-        ' must still be open here, so the copy has to come before the clean-up below.
-        GDI32.BitBlt(hDCMemory, 0, 0, WidthSrc, HeightSrc, hDCSrc, LeftSrc, TopSrc, &HCC0020)
+        ' SourceCopy (SRCCOPY) copies source pixels unchanged. Both DCs must still be open here, so
+        ' the copy has to come before the clean-up below.
+        GDI32.BitBlt(hDCMemory, 0, 0, WidthSrc, HeightSrc, hDCSrc, LeftSrc, TopSrc, CopyPixelOperation.SourceCopy)
         ' Select what was previously selected into the memory DC.
         hBmp = GDI32.SelectObject(hDCMemory, hBmpOld)
 
@@ -400,7 +386,7 @@ Module GDI32
     Public Declare Ansi Function CreateCompatibleBitmap Lib "GDI32.DLL" (ByVal hdc As IntPtr, _
          ByVal nWidth As Integer, ByVal nHeight As Integer) As IntPtr
     Public Declare Ansi Function GetDeviceCaps Lib "GDI32.DLL" (ByVal hdc As IntPtr, _
-         ByVal iCapabilitiy As Integer) As Integer
+         ByVal nIndex As Integer) As Integer
     Public Declare Ansi Function GetSystemPaletteEntries Lib "GDI32.DLL" (ByVal hdc As IntPtr, _
          ByVal wStartIndex As Integer, ByVal wNumEntries As Integer, ByRef lpPaletteEntries As PALETTEENTRY) As Integer
     Public Declare Ansi Function CreatePalette Lib "GDI32.DLL" (ByRef lpLogPalette As LOGPALETTE) As IntPtr
@@ -437,7 +423,7 @@ Module GDI32
     End Structure
 
     <System.Runtime.InteropServices.DllImport("gdi32.dll")> _
-    Public Function DeleteObject(ByVal hDc As IntPtr) As IntPtr
+    Public Function DeleteObject(ByVal hObject As IntPtr) As IntPtr
 
     End Function
 End Module

@@ -19,19 +19,18 @@ Class Menu
     ''' <param name="roXMLWriter">XML writer object</param>
     ''' <returns>Menu handle</returns>
     Public Function Initialize(ByVal WindowHwnd As Integer, ByRef roXMLWriter As System.Xml.XmlTextWriter) As Integer
-        Dim oMenu As Integer = 0
+        Dim hMenu As Integer = 0
         Dim i, n As Integer
         Dim oNewMenuItem As MenuItem
-        Dim oRoot As Xml.XmlElement = Nothing
 
         If roXMLWriter Is Nothing Then Return 0
 
         'get main menu handle
-        oMenu = User32.GetMenu(WindowHwnd)
+        hMenu = User32.GetMenu(WindowHwnd)
         ' GetMenu returns 0 when the window has no menu bar; then nothing is written and 0 is
         ' returned.
-        If oMenu Then
-            n = User32.GetMenuItemCount(oMenu)
+        If hMenu Then
+            n = User32.GetMenuItemCount(hMenu)
             ' A menu with no items writes no empty Menu element.
             If n > 0 Then ' write XML start tag element
                 With roXMLWriter
@@ -42,7 +41,7 @@ Class Menu
                         With oNewMenuItem
                             ' Each item writes all its nested elements before the next sibling
                             ' starts, so XML order follows menu order.
-                            Call .Initialize(oMenu, i, roXMLWriter)
+                            Call .Initialize(hMenu, i, roXMLWriter)
                             Call moSubMenuItems.Add(oNewMenuItem)
                         End With
                     Next
@@ -51,6 +50,6 @@ Class Menu
                 End With
             End If
         End If
-        Return oMenu
+        Return hMenu
     End Function
 End Class
