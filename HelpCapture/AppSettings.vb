@@ -358,8 +358,7 @@ Friend Class AppSettings
 
     Public Shared Property ImageFormat() As Integer
         Get
-            ' Unknown format names read back as index 3, and out-of-range indexes are saved as
-            ' ImageFormats(3), so the list needs at least four entries.
+            ' Unknown format names read back as png, and out-of-range indexes are saved as png.
             Return GetImageFormatIndex(ProjectOptions.StoringConfig.ImageFormat)
         End Get
         Set(ByVal Value As Integer)
@@ -381,7 +380,7 @@ Friend Class AppSettings
     Public Shared ReadOnly Property TextFormat() As Integer
         Get
             ' Fixed value; not stored in either options file.
-            Return 1
+            Return stcstSaveTextFormat.stcstHTML
         End Get
     End Property
 
@@ -760,14 +759,14 @@ Friend Class AppSettings
             End If
         Next
 
-        Return 3
+        Return stcsiSaveImageFormat.stcsiPng
     End Function
 
     Private Shared Function GetImageFormatName(ByVal index As Integer) As String
         If index >= 0 And index < ConfigManager.Options.ImageFormats.Length Then
             Return ConfigManager.Options.ImageFormats(index)
         Else
-            Return ConfigManager.Options.ImageFormats(3)
+            Return ConfigManager.Options.ImageFormats(stcsiSaveImageFormat.stcsiPng)
         End If
     End Function
 End Class

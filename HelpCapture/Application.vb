@@ -70,13 +70,11 @@ Public Class Application
     ' ***** Represents the default format for the save imaging option.
     Public Property DefaultImageSaveFormat() As stcsiSaveImageFormat
         Get
-            ' The stored text is converted back to the enum implicitly.
+            ' The format's index is converted back to the enum implicitly.
             DefaultImageSaveFormat = AppSettings.ImageFormat
         End Get
         Set(ByVal value As stcsiSaveImageFormat)
-            ' CStr of an enum yields its number as text, not its name, so stcsiPng is saved as
-            ' "3".
-            AppSettings.ImageFormat = CStr(value)
+            AppSettings.ImageFormat = value
         End Set
     End Property
 

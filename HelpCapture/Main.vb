@@ -19,9 +19,9 @@ Public Class Image
 
     Public Property MaximumHeight() As Integer
         Get
-            ' Integer Nothing is 0, so an unset or zero height falls back to
-            ' AppSettings.MaximumHeight on each read; a stored 0 never takes effect.
-            If mMaximumHeight = Nothing Then mMaximumHeight = AppSettings.MaximumHeight
+            ' An unset or zero height falls back to AppSettings.MaximumHeight on each read; a stored
+            ' 0 never takes effect.
+            If mMaximumHeight = 0 Then mMaximumHeight = AppSettings.MaximumHeight
             Return (mMaximumHeight)
         End Get
         Set(ByVal value As Integer)
@@ -31,7 +31,7 @@ Public Class Image
     Public Property MaximumWidth() As Integer
         Get
             ' As with MaximumHeight, 0 counts as unset and is replaced by the setting.
-            If mMaximumWidth = Nothing Then mMaximumWidth = AppSettings.MaximumWidth
+            If mMaximumWidth = 0 Then mMaximumWidth = AppSettings.MaximumWidth
             Return (mMaximumWidth)
         End Get
         Set(ByVal value As Integer)
@@ -40,9 +40,8 @@ Public Class Image
     End Property
     Public Property Resize() As Single
         Get
-            ' Single Nothing is 0, so a resize factor of 0 cannot be kept and reads back as
-            ' AppSettings.Resize.
-            If mResize = Nothing Then mResize = AppSettings.Resize
+            ' A resize factor of 0 cannot be kept and reads back as AppSettings.Resize.
+            If mResize = 0 Then mResize = AppSettings.Resize
             Return (mResize)
         End Get
         Set(ByVal value As Single)
@@ -77,7 +76,7 @@ Public Class Image
         Get
             ' Len returns 0 for both Nothing and "", so either one triggers a rebuild. A Nothing
             ' result is rebuilt again on the next read.
-            If Len(mFileFullName) = Nothing Then
+            If Len(mFileFullName) = 0 Then
                 mFileFullName = GetFullName()
             End If
             Return (mFileFullName)
@@ -100,7 +99,7 @@ Public Class Image
         Get
             ' With no explicit path, this reads FullName, which may build the name and create
             ' folders as a side effect.
-            Return (If(Len(mPath) > Nothing, mPath, If(Len(FullName) > Nothing, IO.Path.GetDirectoryName(FullName), Nothing)))
+            Return (If(Len(mPath) > 0, mPath, If(Len(FullName) > 0, IO.Path.GetDirectoryName(FullName), Nothing)))
         End Get
         Set(ByVal value As String)
             mPath = value
@@ -149,8 +148,6 @@ Public Class Image
     ''' </summary>
     Private Function GetFullName() As String
         Dim rsltGetFullName As String = Nothing
-        Dim Extension As String = Nothing
-        Dim ExtensionIndex As Integer = Nothing
         ' Writing through the SaveFormat property also sets Capture to True, so the first FullName
         ' read can change Capture.
         If SaveFormat = stcsiSaveImageFormat.stcsiDefault Then
@@ -158,12 +155,12 @@ Public Class Image
         End If
         Dim Path As String = mPath
         Dim FileName As String = mFileName
-        If Len(Path) = Nothing Then
+        If Len(Path) = 0 Then
             Path = AppSettings.RootFolder
         End If
         ' The image folder is only created when ImageFolder is set; the root folder itself is
         ' never created here.
-        If Len(AppSettings.ImageFolder) > Nothing Then
+        If Len(AppSettings.ImageFolder) > 0 Then
             Path = IO.Path.Combine(Path, AppSettings.ImageFolder)
             If Not IO.Directory.Exists(Path) Then
                 ' If creation fails, the name is still returned.
@@ -174,15 +171,13 @@ Public Class Image
                 End Try
             End If
         End If
-        ' Automatic naming is on only when the setting is exactly the string "1".
-        If Len(FileName) = Nothing AndAlso AppSettings.AutomaticNameEnabled = "1" Then
+        If Len(FileName) = 0 AndAlso AppSettings.AutomaticNameEnabled Then
 
             FileName = AppSettings.DefaultFileName
 
         End If
-        If Len(FileName) > Nothing Then
-            Extension = GetImageExtension(SaveFormat, True)
-            FileName &= Extension
+        If Len(FileName) > 0 Then
+            FileName &= GetImageExtension(SaveFormat, True)
             rsltGetFullName = IO.Path.Combine(Path, FileName)
         End If
         Return (rsltGetFullName)
@@ -222,7 +217,7 @@ Public Class Text
     End Property
     Public Property FullName() As String
         Get
-            If Len(mFileFullName) = Nothing Then
+            If Len(mFileFullName) = 0 Then
                 mFileFullName = GetFullName()
             End If
             Return (mFileFullName)
@@ -243,7 +238,7 @@ Public Class Text
     Public Property Path() As String
         Get
             ' Reading FullName here can build the name and create folders, as with Image.Path.
-            Return (If(Len(mPath) > Nothing, mPath, If(Len(FullName) > Nothing, IO.Path.GetDirectoryName(FullName), Nothing)))
+            Return (If(Len(mPath) > 0, mPath, If(Len(FullName) > 0, IO.Path.GetDirectoryName(FullName), Nothing)))
         End Get
         Set(ByVal value As String)
             mPath = value
@@ -251,8 +246,6 @@ Public Class Text
     End Property
     Private Function GetFullName() As String
         Dim rsltGetFullName As String = Nothing
-        Dim Extension As String = Nothing
-        Dim ExtensionIndex As Integer = Nothing
         ' Writing through SaveFormat sets Capture to True as a side effect of the first FullName
         ' read.
         If SaveFormat = stcstSaveTextFormat.stcstDefault Then
@@ -260,10 +253,10 @@ Public Class Text
         End If
         Dim Path As String = mPath
         Dim FileName As String = mFileName
-        If Len(Path) = Nothing Then
+        If Len(Path) = 0 Then
             Path = AppSettings.RootFolder
         End If
-        If Len(AppSettings.TextFolder) > Nothing Then
+        If Len(AppSettings.TextFolder) > 0 Then
             Path = IO.Path.Combine(Path, AppSettings.TextFolder)
 
         End If
@@ -275,12 +268,11 @@ Public Class Text
 
             End Try
         End If
-        If Len(FileName) = Nothing AndAlso AppSettings.AutomaticNameEnabled = "1" Then
+        If Len(FileName) = 0 AndAlso AppSettings.AutomaticNameEnabled Then
             FileName = AppSettings.DefaultFileName
         End If
-        If Len(FileName) > Nothing Then
-            Extension = GetTextExtension(SaveFormat, True)
-            FileName &= Extension
+        If Len(FileName) > 0 Then
+            FileName &= GetTextExtension(SaveFormat, True)
             rsltGetFullName = IO.Path.Combine(Path, FileName)
         End If
         Return (rsltGetFullName)

@@ -47,9 +47,7 @@ Friend Class Screenshot
 
     Friend Property ImageFullName() As String
         Get
-            Dim tmpResult As String
-            tmpResult = mstrImageFullName
-            ImageFullName = tmpResult
+            ImageFullName = mstrImageFullName
         End Get
         Set(ByVal Value As String)
             mstrImageFullName = Value
@@ -58,8 +56,7 @@ Friend Class Screenshot
 
     Friend ReadOnly Property TextFullName() As String
         Get
-            Dim tmpResult As String = mstrTextFullName
-            TextFullName = tmpResult
+            TextFullName = mstrTextFullName
         End Get
     End Property
 
@@ -249,22 +246,16 @@ Friend Class Screenshot
         Dim strImageEditor As String
         Dim ex As Exception
         Dim iRealResize As Integer
-        Dim img As Image
         Dim mblnOK As Boolean = False
-        Dim frm As frmProgress
-        Dim mrtClient As Rectangle
-        Dim mrtScreen As Rectangle
-        Dim mrtBestSeeWindow As Rectangle
-        Dim mrtWindow As Rectangle
         Dim mstrCommand() As String
 
-1000:   UserCancel = False
+        UserCancel = False
         GlobalVars.ErrorOccured = False
 
-1010:   If File.Exists(Path.Combine(AppSettings.AppPath, "exception.txt")) Then
-1020:       GenerateException()
+        If File.Exists(Path.Combine(AppSettings.AppPath, "exception.txt")) Then
+            GenerateException()
         End If
-1030:   CaptureImage()
+        CaptureImage()
 
         ' Define image and text to be caputred
         Select Case AppSettings.CaptureAction_Session
@@ -340,7 +331,7 @@ Friend Class Screenshot
             If mProcess.Length > 0 Then
                 If AppSettings.StandAloneMode Then
                     ReDim mstrCommand(1)
-                    mstrCommand(0) = CStr(0)
+                    mstrCommand(0) = "0"
                     mstrCommand(1) = mstrTextFullName
                     SendCommand(mstrCommand)
                 End If
@@ -545,11 +536,9 @@ fim:
         Dim strFileNameWithoutExtension As String
         Dim strText As String
         Dim strFileContent As String
-        Dim strsourceFile As String
-        Dim strDestinationFile As String
-        Dim strImageFullName As String
+        Dim strCleanCaptureXsl As String
+        Dim strCapture2TreeXsl As String
         Dim strPath As String
-        Dim strTextFullName As String
         Dim strcaptureviewerfile As String
         Dim strcaptureviewerStart As String
 
@@ -575,7 +564,7 @@ fim:
             .WriteStartDocument()
             .WriteStartElement("Capture")
             .WriteAttributeString("Platform", Platform())
-            .WriteAttributeString("CaptureType", ScreenshootType())
+            .WriteAttributeString("CaptureType", ScreenshotType())
             .WriteAttributeString("Left", Rectangle.Left.ToString)
             .WriteAttributeString("Top", Rectangle.Top.ToString)
             .WriteAttributeString("Width", Rectangle.Width.ToString)
@@ -586,7 +575,7 @@ fim:
             ' Image
             If ParentCapture.Image.Capture Then
                 .WriteStartElement("IMG")
-                ' A fixed placeholder, always non-empty, replaced at 596 once the image path is
+                ' A fixed placeholder, always non-empty, replaced below once the image path is
                 ' known.
                 strText = "%ImageFullName%"
                 If Len(strText) > 0 Then
@@ -628,8 +617,8 @@ fim:
             ElseIf CaptureType = hcctCaptureType.hcctCaptureRectangle Then
                 .CaptureRectangle = True
             End If
-            ' Writes the element tree inside the open Capture element, so it must run before 581
-            ' closes it.
+            ' Writes the element tree inside the open Capture element, so it must run before
+            ' WriteEndElement below closes it.
             .Initialize(writer, 0, CursorPosX, CursorPosY, False, True)
             .Dispose()
         End With
@@ -658,18 +647,18 @@ fim:
         streamOutput = ConvertStringToMemoryStream(strFileContent)
 
         ' Only the folder and base name of the chosen text file are used; the written file gets
-        ' .htm or .xml at 670, 672 or 677. For example, "C:\Docs\page.txt" may be written as
+        ' .htm or .xml below. For example, "C:\Docs\page.txt" may be written as
         ' "C:\Docs\page.htm".
         strFileExtension = System.IO.Path.GetExtension(mstrTextFullName)
         strFileNameWithoutExtension = System.IO.Path.GetFileNameWithoutExtension(mstrTextFullName)
         strPath = System.IO.Path.GetDirectoryName(mstrTextFullName)
 
-        strsourceFile = System.IO.Path.Combine(AppSettings.AppPath, "cleancapture.xsl")
-        strDestinationFile = System.IO.Path.Combine(AppSettings.AppDataFolder, "capture2tree.xsl")
+        strCleanCaptureXsl = System.IO.Path.Combine(AppSettings.AppPath, "cleancapture.xsl")
+        strCapture2TreeXsl = System.IO.Path.Combine(AppSettings.AppDataFolder, "capture2tree.xsl")
         strcaptureviewerfile = System.IO.Path.Combine(AppSettings.AppPath, "tree2html.xsl")
 
         ' Without the first stylesheet, the raw capture XML is written under the exact chosen name.
-        If Not File.Exists(strsourceFile) Then
+        If Not File.Exists(strCleanCaptureXsl) Then
             ' only for tests
             File.WriteAllBytes(mstrTextFullName, streamOutput.ToArray)
         Else
@@ -678,16 +667,16 @@ fim:
             If GlobalVars.TraceOn Then File.WriteAllBytes(Path.Combine(strPath, strFileNameWithoutExtension & "_in.xml"), streamOutput.ToArray)
 
             ' first Transformation (removes extra tags)
-            If File.Exists(strsourceFile) Then
-                outputStream = XmlTransform(streamOutput, strsourceFile)
+            If File.Exists(strCleanCaptureXsl) Then
+                outputStream = XmlTransform(streamOutput, strCleanCaptureXsl)
                 If GlobalVars.TraceOn Then File.WriteAllBytes(Path.Combine(strPath, strFileNameWithoutExtension & "_cc.xml"), outputStream.ToArray)
                 ' second Transformation to see the adicional files
-                If File.Exists(strDestinationFile) Then
+                If File.Exists(strCapture2TreeXsl) Then
 
                     ' A fresh stream over the first result, so the second transform reads from
                     ' position 0.
                     streamOutput = New System.IO.MemoryStream(outputStream.ToArray)
-                    outputStream = XmlTransform(streamOutput, strDestinationFile)
+                    outputStream = XmlTransform(streamOutput, strCapture2TreeXsl)
 
                     If GlobalVars.TraceOn Then File.WriteAllBytes(Path.Combine(strPath, strFileNameWithoutExtension & "_c2t.xml"), outputStream.ToArray)
 
@@ -697,8 +686,8 @@ fim:
                         streamOutput = New System.IO.MemoryStream(outputStream.ToArray)
 
                         ' Lazily matches everything after src=" or src=' up to the first
-                        ' occurrence of the ImageFolder text, so the replace at 668 turns absolute
-                        ' paths into relative ones. For example, src="C:\Docs\Images\a.png" with
+                        ' occurrence of the ImageFolder text, so the Regex.Replace below turns
+                        ' absolute paths into relative ones. For example, src="C:\Docs\Images\a.png" with
                         ' ImageFolder "Images" becomes src="Images\a.png". Only backslashes are
                         ' escaped, so ImageFolder must hold no other regex metacharacters.
                         Dim Pattern As String = "(?<=src=([""\'])).*?(?=" & AppSettings.ImageFolder.Replace("\", "\\") & ")"
@@ -791,16 +780,16 @@ fim:
         StreamInput.Position = 0
 
         Dim reader As XmlReader
-        Dim xslsetting = New XmlReaderSettings()
+        Dim readerSettings = New XmlReaderSettings()
         If EnableDtd Then
-            xslsetting.DtdProcessing = DtdProcessing.Parse
+            readerSettings.DtdProcessing = DtdProcessing.Parse
         Else
-            xslsetting.DtdProcessing = DtdProcessing.Prohibit
+            readerSettings.DtdProcessing = DtdProcessing.Prohibit
         End If
-        reader = XmlReader.Create(StreamInput, xslsetting)
+        reader = XmlReader.Create(StreamInput, readerSettings)
         Dim Transform As New XslCompiledTransform
         Dim xs As New XsltSettings
-        Dim c As New MemoryStream
+        Dim outputStream As New MemoryStream
 
         If arguments Is Nothing Then arguments = New XsltArgumentList
 
@@ -813,11 +802,11 @@ fim:
         ' Load gets no resolver, so the stylesheet's external resources, such as xsl:import and
         ' xsl:include, are not resolved.
         Transform.Load(XslFile, xs, Nothing)
-        Transform.Transform(reader, arguments, c)
+        Transform.Transform(reader, arguments, outputStream)
 
         ' The returned stream is positioned at its end; callers use ToArray, which ignores
         ' Position.
-        Return c
+        Return outputStream
 
     End Function
 
@@ -851,21 +840,21 @@ fim:
     ''' <summary>
     ''' Accessible captures are reported as "Capture Window"; Default and Animated return Nothing.
     ''' </summary>
-    Private Function ScreenshootType() As String
+    Private Function ScreenshotType() As String
 
-        ScreenshootType = vbNullString
+        ScreenshotType = vbNullString
 
         Select Case CaptureType
             Case hcctCaptureType.hcctCaptureScreen
-                ScreenshootType = "Capture Screen"
+                ScreenshotType = "Capture Screen"
             Case hcctCaptureType.hcctCaptureWindow, hcctCaptureType.hcctCaptureAccessible
-                ScreenshootType = "Capture Window"
+                ScreenshotType = "Capture Window"
             Case hcctCaptureType.hcctCaptureActiveWindow
-                ScreenshootType = "Capture Active Window"
+                ScreenshotType = "Capture Active Window"
             Case hcctCaptureType.hcctCaptureActiveWindowClient
-                ScreenshootType = "Capture Active Window Client"
+                ScreenshotType = "Capture Active Window Client"
             Case hcctCaptureType.hcctCaptureRectangle
-                ScreenshootType = "Capture Rectangle"
+                ScreenshotType = "Capture Rectangle"
         End Select
 
     End Function
@@ -905,8 +894,8 @@ fim:
     Private Function AddIndex(ByVal strFullName As String) As String
         Dim iCount As Integer
         Dim iAutomaticIndex As Integer = 0
-        Dim iArrSizeIfDocumented(0) As Integer
-        Dim strCondition As String
+        Dim iArrFoundIndexes(0) As Integer
+        Dim strFoundFile As String
         Dim iImageIndexTmp As Integer
 
         If Not AppSettings.AutomaticNameEnabled Then Return strFullName
@@ -914,24 +903,23 @@ fim:
         Dim strExtension As String = Path.GetExtension(strFullName)
         Dim strfilenameWithoutExt As String = Path.GetFileNameWithoutExtension(strFullName)
         Dim strFilePathWithSufix As String = Mid(strFullName, 1, Len(strFullName) - Len(strExtension))
-        Dim dblAutomaticIndex As Double
 
         If iAutomaticIndex = 0 Then
-            strCondition = Dir$(strFilePathWithSufix & "*.*")
-            Do While Not strCondition = ""
-                ReDim Preserve iArrSizeIfDocumented(UBound(iArrSizeIfDocumented) + 1)
+            strFoundFile = Dir$(strFilePathWithSufix & "*.*")
+            Do While Not strFoundFile = ""
+                ReDim Preserve iArrFoundIndexes(UBound(iArrFoundIndexes) + 1)
                 ' Val reads the leading number after the base name: "3.png" gives 3, while ".png"
                 ' and "gun.png" give 0. A zero leaves the slot at 0, which still counts as a match
                 ' in the loop below.
-                iImageIndexTmp = Val(Mid(strCondition, Len(strfilenameWithoutExt) + 1))
-                If iImageIndexTmp > 0 Then iArrSizeIfDocumented(UBound(iArrSizeIfDocumented)) = iImageIndexTmp
-                strCondition = Dir$()
+                iImageIndexTmp = Val(Mid(strFoundFile, Len(strfilenameWithoutExt) + 1))
+                If iImageIndexTmp > 0 Then iArrFoundIndexes(UBound(iArrFoundIndexes)) = iImageIndexTmp
+                strFoundFile = Dir$()
             Loop
 
-            For iCount = 1 To UBound(iArrSizeIfDocumented)
+            For iCount = 1 To UBound(iArrFoundIndexes)
                 ' Because each value is compared against the running result, this ends at one more
                 ' than the highest suffix found, whatever order Dir returns the files in.
-                If iArrSizeIfDocumented(iCount) >= iAutomaticIndex Then iAutomaticIndex = iArrSizeIfDocumented(iCount) + 1
+                If iArrFoundIndexes(iCount) >= iAutomaticIndex Then iAutomaticIndex = iArrFoundIndexes(iCount) + 1
             Next iCount
 
         End If
@@ -961,16 +949,12 @@ fim:
 
         Dim strPathFileName As String
 
-        Dim strTmpFolder As String
         Dim strTmpImageFolder As String
-        Dim iCountImage As Integer
         Dim e As Exception
 
         strPathFileName = ReplaceSubst(AppSettings.DefaultFileName)
         strBasePathFolder = ""
         strTmpImageFolder = ""
-        iCountImage = 0
-        Dim mstrFileImage As String = Nothing
 
         mImageType = GetImageType()
 
@@ -1064,7 +1048,7 @@ fim:
         End If
 
 
-        If AppSettings.AutomaticNameEnabled = "1" Then
+        If AppSettings.AutomaticNameEnabled Then
             mstrImageFullName = AddIndex(mstrImageFullName)
             mstrTextFullName = AddIndex(mstrTextFullName)
         End If
@@ -1178,7 +1162,6 @@ fim:
 
     Private Function RemoveInvalidCharsFromFilename(ByVal vstrFilename As String, Optional ByVal ReplaceSpaceByUnderscore As Boolean = False) As String
         Dim Car As Char
-        Dim Contador As Integer
 
         ' A missing or empty name becomes "unnamed", so the file name never loses its base part.
         If vstrFilename Is Nothing Then Return "unnamed"
@@ -1238,7 +1221,7 @@ fim:
 
     Public Function ReadAll(ByVal memStream As MemoryStream) As String
 
-        Dim x As StreamReader
+        Dim reader As StreamReader
         Dim result As String
         Dim Position As Long
 
@@ -1250,8 +1233,8 @@ fim:
 
         ' The reader is not disposed, because disposing a StreamReader also closes memStream,
         ' which callers still use.
-        x = New StreamReader(memStream)
-        result = x.ReadToEnd()
+        reader = New StreamReader(memStream)
+        result = reader.ReadToEnd()
 
         'recolocar na posição previamente gravada
         memStream.Position = Position
