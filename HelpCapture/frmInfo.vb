@@ -26,35 +26,35 @@ Public Class frmInfo
     ''' Runs on every activation, so the text follows the latest WhatCapture value.
     ''' </summary>
     Private Sub frmInfo_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
-        Dim _title, _text As String
-        _title = "How to Capture"
-        _text = ""
+        Dim strTitle, strText As String
+        strTitle = "How to Capture"
+        strText = ""
         Select Case _WhatCapture
             Case Screenshot.hcctCaptureType.hcctCaptureWindow
-                _text = "Move cursor: set initial capture position" & vbNewLine & _
+                strText = "Move cursor: set initial capture position" & vbNewLine & _
                     "Drag borders: refine area you want to capture" & vbNewLine & _
                     "Press PrtScn: capture selected area" & vbNewLine & _
                     "Press Esc: abort capture"
             Case Screenshot.hcctCaptureType.hcctCaptureAnimated
-                _text = "Move cursor: set initial capture position" & vbNewLine & _
+                strText = "Move cursor: set initial capture position" & vbNewLine & _
                     "Drag borders: refine area you want to capture" & vbNewLine & _
                     "Press PrtScn: capture selected area" & vbNewLine & _
                     "Press Esc: abort capture"
                 ' The search text must match the line above exactly, or the animated keys are
                 ' never shown.
-                _text = _text.Replace("Press PrtScn: capture selected area", _
+                strText = strText.Replace("Press PrtScn: capture selected area", _
                     "Press PrtScn: start making screenshots" & vbNewLine & _
                     "Press again PrtScn: stop making screenshots")
             Case Else
-                _title = ""
+                strTitle = ""
         End Select
-        Me.Text = _title
-        Me.lblInfo.Text = _text
+        Me.Text = strTitle
+        Me.lblInfo.Text = strText
     End Sub
     Private Sub OpenHelp()
-        Dim _helpName As String
+        Dim strHelpPath As String
 
-        _helpName = System.IO.Path.Combine(AppSettings.AppPath, "helpcapture.chm")
-        Help.ShowHelp(Me, "file://" & _helpName, CNetHelpProvider.GetHelpKeyword(Me))
+        strHelpPath = System.IO.Path.Combine(AppSettings.AppPath, "helpcapture.chm")
+        Help.ShowHelp(Me, "file://" & strHelpPath, CNetHelpProvider.GetHelpKeyword(Me))
     End Sub
 End Class

@@ -32,14 +32,14 @@ Public Class frmListViewer
     End Sub
 #End Region
 
-#Region "private methods to perform listwiew drag & drop"
+#Region "private methods to perform listview drag & drop"
     Private Sub ListViewerControl_ItemDrag(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs) Handles ListViewerControl.ItemDrag
-        ListViewerControl.DoDragDrop(SelectedItemsText, DragDropEffects.Copy)
+        ListViewerControl.DoDragDrop(SelectedItemsData, DragDropEffects.Copy)
     End Sub
     ''' <summary>
     ''' Plain text has one item per line; the HTML has one table row per item.
     ''' </summary>
-    Private Function SelectedItemsText()
+    Private Function SelectedItemsData()
         Dim dragString As New StringBuilder
         Dim dragStringHtml As New StringBuilder("<table>")
         Dim item As ListViewItem

@@ -95,7 +95,7 @@ Partial Class frmOptions
         Me.lblHotkeyImageToClipboard = New System.Windows.Forms.Label()
         Me.hkcHotkeyImageToClipboard = New HelpCapture.HotkeyControl()
         Me.tpStoringFiles = New System.Windows.Forms.TabPage()
-        Me.LabelInforRootFolder = New System.Windows.Forms.Label()
+        Me.LabelInfoRootFolder = New System.Windows.Forms.Label()
         Me.lblRootFolder = New System.Windows.Forms.Label()
         Me.cboRootFolder = New System.Windows.Forms.ComboBox()
         Me.cmdBrowseFolder = New System.Windows.Forms.Button()
@@ -372,7 +372,7 @@ Partial Class frmOptions
         '
         'tpStoringFiles
         '
-        Me.tpStoringFiles.Controls.Add(Me.LabelInforRootFolder)
+        Me.tpStoringFiles.Controls.Add(Me.LabelInfoRootFolder)
         Me.tpStoringFiles.Controls.Add(Me.lblRootFolder)
         Me.tpStoringFiles.Controls.Add(Me.cboRootFolder)
         Me.tpStoringFiles.Controls.Add(Me.cmdBrowseFolder)
@@ -387,13 +387,13 @@ Partial Class frmOptions
         Me.tpStoringFiles.Text = "Storing Files"
         Me.tpStoringFiles.UseVisualStyleBackColor = True
         '
-        'LabelInforRootFolder
+        'LabelInfoRootFolder
         '
-        Me.LabelInforRootFolder.Location = New System.Drawing.Point(8, 6)
-        Me.LabelInforRootFolder.Name = "LabelInforRootFolder"
-        Me.LabelInforRootFolder.Size = New System.Drawing.Size(476, 28)
-        Me.LabelInforRootFolder.TabIndex = 0
-        Me.LabelInforRootFolder.Text = "Captures are stored under the root folder; the image and text folders are relative to it."
+        Me.LabelInfoRootFolder.Location = New System.Drawing.Point(8, 6)
+        Me.LabelInfoRootFolder.Name = "LabelInfoRootFolder"
+        Me.LabelInfoRootFolder.Size = New System.Drawing.Size(476, 28)
+        Me.LabelInfoRootFolder.TabIndex = 0
+        Me.LabelInfoRootFolder.Text = "Captures are stored under the root folder; the image and text folders are relative to it."
         '
         'lblRootFolder
         '

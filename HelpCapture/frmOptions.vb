@@ -31,7 +31,7 @@ Partial Public Class frmOptions
     Friend WithEvents LabelInfoHotkeys As System.Windows.Forms.Label
     Friend WithEvents LabelInfoResize As System.Windows.Forms.Label
     Friend WithEvents LabelInfoStore As System.Windows.Forms.Label
-    Friend WithEvents LabelInforRootFolder As System.Windows.Forms.Label
+    Friend WithEvents LabelInfoRootFolder As System.Windows.Forms.Label
     Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
     Friend WithEvents LabelInfoEditor As System.Windows.Forms.Label
     Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip

@@ -51,7 +51,7 @@ Friend Class frmProgress
 
     End Sub
 
-    Private Sub tmr_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles mSystemTimer.Elapsed
+    Private Sub mSystemTimer_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles mSystemTimer.Elapsed
 
         With (picProgress)
 

@@ -258,7 +258,7 @@ Partial Public Class frmOptions
 
     Private Function TestHotkey(ByVal Hotkey As System.Windows.Forms.Keys, _
         ByVal HotkeyModifiers As System.Windows.Forms.Keys) As Boolean
-        Dim hotkeyInfo As Boolean = False
+        Dim hotkeyFree As Boolean = False
         Dim allModifiers As Integer
         ' Win32 modifier flags: 1 = Alt, 2 = Control, 4 = Shift
         Select Case HotkeyModifiers
@@ -279,15 +279,15 @@ Partial Public Class frmOptions
         End Select
 
         ' call api function to register hot key
-        Dim hotkeyRegReult As Boolean = User32.RegisterHotkey(Me.Handle, 100, allModifiers, Hotkey)
+        Dim hotkeyRegResult As Boolean = User32.RegisterHotkey(Me.Handle, 100, allModifiers, Hotkey)
         ' if the hot key could be registered, it is not in use already
-        If hotkeyRegReult = True Then
-            hotkeyInfo = True
+        If hotkeyRegResult = True Then
+            hotkeyFree = True
             'unregister hot key
             User32.UnregisterHotkey(CInt(Me.Handle), 100)
         End If
 
-        Return hotkeyInfo
+        Return hotkeyFree
     End Function
 
     Private Sub hkcHotkeyGenerateDocument_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles hkcHotkeyGenerateDocument.TextChanged
@@ -771,10 +771,10 @@ Partial Public Class frmOptions
         End If
     End Sub
     Private Sub ExtraTextDelete()
-        Dim DialogResult As DialogResult
+        Dim answer As DialogResult
         ' No is the default button, so pressing Enter does not delete.
-        DialogResult = MessageBox.Show("Do you want to delete selected Extra Text?", "", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
-        If DialogResult = Windows.Forms.DialogResult.Yes Then
+        answer = MessageBox.Show("Do you want to delete selected Extra Text?", "", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
+        If answer = Windows.Forms.DialogResult.Yes Then
             lvItem.Remove()
             lvItem = Nothing
             DataChanged(True)
@@ -822,8 +822,6 @@ Partial Public Class frmOptions
         CaptureParametersMenuItem3.Click, CaptureParametersMenuItem4.Click, _
         CaptureParametersMenuItem5.Click, CaptureParametersMenuItem6.Click, _
         CaptureParametersMenuItem7.Click
-        Dim prmString As String
-        prmString = CType(sender, ToolStripItem).Text
         ' Paste inserts the menu item's text at the caret of the edit box and replaces any
         ' selected text.
         txtListItemEdit.Paste(CType(sender, ToolStripItem).Text)
@@ -905,10 +903,10 @@ Partial Public Class frmOptions
         ' The lookbehind and lookahead leave out "{@" and "}", so only the names are joined. For
         ' example, "{@Value} - {@Description}" gives "ValueDescription", and text with no
         ' parameters gives "".
-        Dim sRegexMatch As String = "(?<={@).*?(?=})"
+        Dim sRegexPattern As String = "(?<={@).*?(?=})"
         Dim sXslParamName As String
         GetNodetype = ""
-        For Each objMatch As Match In Regex.Matches(ExtraString, sRegexMatch)
+        For Each objMatch As Match In Regex.Matches(ExtraString, sRegexPattern)
             sXslParamName = objMatch.ToString
             GetNodetype &= sXslParamName
         Next
@@ -919,10 +917,10 @@ Partial Public Class frmOptions
         ' "and". For example, "{@Value} {@Description}" gives "string(@Value) and
         ' string(@Description)". An empty attribute gives an empty string, which XPath treats as
         ' false.
-        Dim sRegexMatch As String = "(?<={)@.*?(?=})"
+        Dim sRegexPattern As String = "(?<={)@.*?(?=})"
         Dim sXslParamName As String
         Dim strStrBuilder As New StringBuilder
-        For Each objMatch As Match In Regex.Matches(ExtraString, sRegexMatch)
+        For Each objMatch As Match In Regex.Matches(ExtraString, sRegexPattern)
             sXslParamName = objMatch.ToString
             If strStrBuilder.Length = 0 Then
                 strStrBuilder.Append("string(" & sXslParamName & ")")

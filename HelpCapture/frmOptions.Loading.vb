@@ -35,7 +35,7 @@ Partial Public Class frmOptions
         End If
     End Sub
     Private Sub frmOptions_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim iH As Integer
+        Dim iOldTop As Integer
         Dim r As RectangleF = New RectangleF(tpCaptureActions.Left, _
                                            tpCaptureActions.Top, _
                                            tpCaptureActions.Width, _
@@ -69,12 +69,12 @@ Partial Public Class frmOptions
 
         LoadCurrentOptions()
 
-        'fix tableayout table position
-        iH = TableLayoutPanel1.Top
+        'place TableLayoutPanel1 below the toolbar
+        iOldTop = TableLayoutPanel1.Top
         ' Places the table 8 px below the toolbar and grows the form by the same amount. For
         ' example, Top 40 and a toolbar bottom of 60 give Top 68, and the form grows by 28.
         TableLayoutPanel1.Top = tsbAbout.Bounds.Y + tsbAbout.Height + 8
-        Me.Height = Me.Height + (TableLayoutPanel1.Top - iH)
+        Me.Height = Me.Height + (TableLayoutPanel1.Top - iOldTop)
 
         SetExtraTexts()
         Me.ExtraTextsToolStrip.Visible = True
@@ -85,9 +85,9 @@ Partial Public Class frmOptions
         Dim f As String
         Dim contents As String
         Dim c As String
-        Dim NODES_IN_THE_NEXT_LEVEL As XmlNodeList
-        Dim doc_myHtml As XmlDocument
-        Dim htmlNode As XmlNode
+        Dim childNodes As XmlNodeList
+        Dim fragmentDoc As XmlDocument
+        Dim rootNode As XmlNode
 
         Dim nI As Integer
         Dim li As ListViewItem
@@ -110,29 +110,29 @@ Partial Public Class frmOptions
         c = GetContent(contents)
 
         ' add root node to fragment (fragment in c)
-        doc_myHtml = New XmlDocument()
+        fragmentDoc = New XmlDocument()
         ' The fragment may hold several top-level elements, and LoadXml needs a single root, so it
         ' is wrapped in root. A malformed fragment makes LoadXml throw an XmlException.
-        doc_myHtml.LoadXml("<root>" & c & "</root>")
+        fragmentDoc.LoadXml("<root>" & c & "</root>")
 
-        htmlNode = doc_myHtml.DocumentElement
+        rootNode = fragmentDoc.DocumentElement
 
         ' select the nodes on the next level
-        NODES_IN_THE_NEXT_LEVEL = htmlNode.SelectSingleNode("//root").ChildNodes
+        childNodes = rootNode.SelectSingleNode("//root").ChildNodes
 
-        If NODES_IN_THE_NEXT_LEVEL.Count > 0 Then
+        If childNodes.Count > 0 Then
 
-            For nI = 0 To NODES_IN_THE_NEXT_LEVEL.Count - 1
+            For nI = 0 To childNodes.Count - 1
                 ' Only children with a Text attribute become list items. Nodetype goes into Tag,
                 ' and Include checks the item only when it equals "true", ignoring case. If
                 ' Include is missing, the item stays unchecked.
-                If IsNothing(NODES_IN_THE_NEXT_LEVEL.Item(nI).Attributes("Text")) = False Then
-                    li = New ListViewItem(NODES_IN_THE_NEXT_LEVEL.Item(nI).Attributes("Text").Value)
-                    If IsNothing(NODES_IN_THE_NEXT_LEVEL.Item(nI).Attributes("Nodetype")) = False Then
-                        li.Tag = NODES_IN_THE_NEXT_LEVEL.Item(nI).Attributes("Nodetype").Value
+                If IsNothing(childNodes.Item(nI).Attributes("Text")) = False Then
+                    li = New ListViewItem(childNodes.Item(nI).Attributes("Text").Value)
+                    If IsNothing(childNodes.Item(nI).Attributes("Nodetype")) = False Then
+                        li.Tag = childNodes.Item(nI).Attributes("Nodetype").Value
                     End If
-                    If IsNothing(NODES_IN_THE_NEXT_LEVEL.Item(nI).Attributes("Include")) = False Then
-                        li.Checked = (String.Compare(NODES_IN_THE_NEXT_LEVEL.Item(nI).Attributes("Include").Value, "true", True) = 0)
+                    If IsNothing(childNodes.Item(nI).Attributes("Include")) = False Then
+                        li.Checked = (String.Compare(childNodes.Item(nI).Attributes("Include").Value, "true", True) = 0)
                     End If
 
                     Me.ExtraTextsListView.Items.Add(li)

@@ -12,18 +12,18 @@ Partial Public Class frmOptions
         Handles cmdSelectHtmlTemplate.Click
 
         Dim fileOpenDlg As New OpenFileDialog
-        Dim mfHtmlTemplate As String = txtHtmlTemplate.Text
-        Dim mfDefaultTemplateFname As String = ""
-        Dim mfDefaultTemplateDir As String = ""
+        Dim strHtmlTemplate As String = txtHtmlTemplate.Text
+        Dim strDefaultTemplateFileName As String = ""
+        Dim strDefaultTemplateDir As String = ""
 
 
-        If Len(mfHtmlTemplate) > 0 Then
+        If Len(strHtmlTemplate) > 0 Then
 
-            mfDefaultTemplateDir = IO.Path.GetDirectoryName(mfHtmlTemplate)
-            mfDefaultTemplateFname = IO.Path.GetFileName(mfHtmlTemplate)
+            strDefaultTemplateDir = IO.Path.GetDirectoryName(strHtmlTemplate)
+            strDefaultTemplateFileName = IO.Path.GetFileName(strHtmlTemplate)
 
         Else
-            mfDefaultTemplateDir = AppSettings.AppTemplateFolder()
+            strDefaultTemplateDir = AppSettings.AppTemplateFolder()
 
         End If
 
@@ -31,14 +31,14 @@ Partial Public Class frmOptions
         With fileOpenDlg
             .Title = "Select HTML file"
 
-            If Directory.Exists(mfDefaultTemplateDir) Then
-                .InitialDirectory = mfDefaultTemplateDir
+            If Directory.Exists(strDefaultTemplateDir) Then
+                .InitialDirectory = strDefaultTemplateDir
             Else
                 .InitialDirectory = AppSettings.AppTemplateFolder()
             End If
 
             .Filter = "HTML file (*.html,*.htm)|*.html;*.htm"
-            .FileName = mfDefaultTemplateFname
+            .FileName = strDefaultTemplateFileName
 
             If .ShowDialog() = Windows.Forms.DialogResult.OK Then
                 txtHtmlTemplate.Text = .FileName
@@ -66,27 +66,27 @@ Partial Public Class frmOptions
     Private Sub cmdSelect_Click(sender As System.Object, e As System.EventArgs) Handles cmdSelect.Click
 
         Dim fileOpenDlg As New OpenFileDialog
-        Dim mfDefaultFname As String = ""
-        Dim mfDefaultDir As String = ""
+        Dim strDefaultFileName As String = ""
+        Dim strDefaultDir As String = ""
 
 
         ' When the project options file is the general options file, start in the root folder;
         ' otherwise start in the folder of the current project file.
         If AppSettings.ProjectOptionsFile = AppSettings.OptionsFile Then
-            mfDefaultDir = cboRootFolder.Text
+            strDefaultDir = cboRootFolder.Text
         Else
-            mfDefaultDir = IO.Path.GetDirectoryName(AppSettings.ProjectOptionsFile)
+            strDefaultDir = IO.Path.GetDirectoryName(AppSettings.ProjectOptionsFile)
         End If
 
         With fileOpenDlg
             .Title = "Select Project Options file"
 
-            If Directory.Exists(mfDefaultDir) Then
-                .InitialDirectory = mfDefaultDir
+            If Directory.Exists(strDefaultDir) Then
+                .InitialDirectory = strDefaultDir
             End If
 
             .Filter = "Project Options file (*.hproj)|*.hproj"
-            .FileName = mfDefaultFname
+            .FileName = strDefaultFileName
 
             If .ShowDialog() = Windows.Forms.DialogResult.OK Then
                 ' The new path is stored before LoadProjectOptions runs.
@@ -109,20 +109,20 @@ Partial Public Class frmOptions
     Private Function GetContent(ByVal sourcestring As String) As String
 
 
-        Dim mfTextRegex As Regex = _
+        Dim textRegex As Regex = _
         New Regex("<!--begin extra nodes [^>]*>(.*?)<!--end extra nodes [^>]*>", RegexOptions.Singleline)
-        Dim mfReturnContent As String = ""
+        Dim strContent As String = ""
 
-        If mfTextRegex.IsMatch(sourcestring) Then
-            mfReturnContent = mfTextRegex.Match(sourcestring).Groups(1).ToString()
+        If textRegex.IsMatch(sourcestring) Then
+            strContent = textRegex.Match(sourcestring).Groups(1).ToString()
 
             ' Only the xsl:if tags are removed, in any letter case; the text inside them is kept.
-            mfReturnContent = Regex.Replace(mfReturnContent, "<xsl:if([^>])*>", "", RegexOptions.IgnoreCase)
-            mfReturnContent = Regex.Replace(mfReturnContent, "</xsl:if([^>])*>", "", RegexOptions.IgnoreCase)
+            strContent = Regex.Replace(strContent, "<xsl:if([^>])*>", "", RegexOptions.IgnoreCase)
+            strContent = Regex.Replace(strContent, "</xsl:if([^>])*>", "", RegexOptions.IgnoreCase)
 
         End If
 
-        Return mfReturnContent
+        Return strContent
 
     End Function
 
@@ -143,36 +143,35 @@ Partial Public Class frmOptions
     ''' </summary>
     Private Function GetIndent(ByRef FileContent As String) As String
 
-        Dim mfBegPos As Integer
-        Dim mfFirstChar As Char
-        Dim mfArrContent() As String
-        Dim mfArrSeparators() As String = New String(0) {}
+        Dim iIndentLength As Integer
+        Dim chIndent As Char
+        Dim arrLines() As String
+        Dim arrSeparators() As String = New String(0) {}
 
 
-        mfArrSeparators(0) = ControlChars.CrLf.ToString
+        arrSeparators(0) = ControlChars.CrLf
 
-        Dim mfSearch As String = ""
         Dim x As Integer
-        Dim mfFound As Integer
+        Dim iMarkerPos As Integer
 
-        mfBegPos = 0
-        mfFirstChar = " "
+        iIndentLength = 0
+        chIndent = " "
 
         'Convert string to array of strings using the "separators"
-        mfArrContent = (FileContent.Split(mfArrSeparators, StringSplitOptions.RemoveEmptyEntries))
+        arrLines = (FileContent.Split(arrSeparators, StringSplitOptions.RemoveEmptyEntries))
 
-        For x = 0 To mfArrContent.Length - 1
-            mfFound = InStr(mfArrContent(x), "<!--begin extra nodes -->", CompareMethod.Text)
+        For x = 0 To arrLines.Length - 1
+            iMarkerPos = InStr(arrLines(x), "<!--begin extra nodes -->", CompareMethod.Text)
 
-            If mfFound > 0 Then
-                mfBegPos = mfFound - 1
+            If iMarkerPos > 0 Then
+                iIndentLength = iMarkerPos - 1
                 ' This assumes the indent uses one kind of character, all spaces or all tabs.
-                mfFirstChar = CChar(mfArrContent(x).Substring(0, 1))
+                chIndent = CChar(arrLines(x).Substring(0, 1))
                 Exit For
             End If
         Next
 
-        Return New String(mfFirstChar, mfBegPos)
+        Return New String(chIndent, iIndentLength)
 
     End Function
 
@@ -201,7 +200,7 @@ Partial Public Class frmOptions
 
         If ExtraTextsListView.SelectedItems.Count > 0 Then
 
-            lvItem = CType(ExtraTextsListView.SelectedItems(0), ListViewItem)
+            lvItem = ExtraTextsListView.SelectedItems(0)
             ExtraTextEdit()
 
         End If
