@@ -54,7 +54,7 @@ namespace CaptureViewer {
         private System.Windows.Forms.HelpProvider SyraLioHelpProvider;
 
         private string _XmlSourceFile = "";
-        private string _Text = "html";
+        private string _TextType = "html";
 
         public CaptureViewerForm() {
             InitializeComponent();
@@ -71,7 +71,7 @@ namespace CaptureViewer {
             // The comparison ignores case, so "-TEXT=PLAIN" also selects plain text; any other
             // second argument keeps HTML.
             if (0 == String.Compare(param, "-text=plain", true))
-                _Text = "plain";
+                _TextType = "plain";
 
             InitializeComponent();
         }
@@ -81,7 +81,7 @@ namespace CaptureViewer {
 
             // TextType is set before Datasource so items loaded from the file use the chosen
             // format.
-            CaptureViewerControl.TextType = _Text;
+            CaptureViewerControl.TextType = _TextType;
 
             if (_XmlSourceFile.Length > 0)
                 CaptureViewerControl.Datasource = _XmlSourceFile;
@@ -150,15 +150,15 @@ namespace CaptureViewer {
                 int PosY = (int)key.GetValue("Y", DesktopBounds.Y);
                 if (PosY < 0) PosY = 0;
 
-                int Width = (int)key.GetValue("Width", DesktopBounds.Width);
+                int PosWidth = (int)key.GetValue("Width", DesktopBounds.Width);
                 // Width and height are held to at least 30 pixels so a stored collapsed size
                 // cannot leave the window too small to grab.
-                if (Width < 30) Width = 30;
+                if (PosWidth < 30) PosWidth = 30;
 
-                int Height = (int)key.GetValue("Height", DesktopBounds.Height);
-                if (Height < 30) Height = 30;
+                int PosHeight = (int)key.GetValue("Height", DesktopBounds.Height);
+                if (PosHeight < 30) PosHeight = 30;
 
-                DesktopBounds = new System.Drawing.Rectangle(PosX, PosY, Width, Height);
+                DesktopBounds = new System.Drawing.Rectangle(PosX, PosY, PosWidth, PosHeight);
 
                 key.Close();
             } catch { }

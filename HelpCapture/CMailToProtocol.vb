@@ -67,10 +67,10 @@ Friend Class CMailToProtocol
   ' Send the message
   Public Function Send() As Boolean
     Const strFunctionName As String = "Send"
-    Dim strIn As String
+    Dim strOperation As String
     Dim strOut As String
-    Dim strProb As String
-    Dim strDir As String
+    Dim strParameters As String
+    Dim strDirectory As String
     Dim iParmPos As Integer
 
     ' Try CDO first.
@@ -117,9 +117,9 @@ Friend Class CMailToProtocol
         Next
       End If
     End If
-    ' strIn, strProb and strDir are never assigned, so ShellExecute gets Nothing for the verb,
-    ' parameters and directory.
-    iParmPos = ShellExecute(0, strIn, strOut, strProb, strDir, 1)
+    ' strOperation, strParameters and strDirectory are never assigned, so ShellExecute gets
+    ' Nothing for the verb, parameters and directory.
+    iParmPos = ShellExecute(0, strOperation, strOut, strParameters, strDirectory, 1)
     ' ShellExecute reports success with a value above 32.
     If iParmPos <= 32 Then
       Return False
@@ -130,71 +130,57 @@ Friend Class CMailToProtocol
   ' caller will use an alternative method.
   Private Function SendMailByCDO() As Boolean
     Const cstrSource = mcstrModuleName & "::SendMailByCDO"
-    Dim iPos As Integer
 
     ' Any failure, including CDO not being registered, ends in False, and Send then falls back
     ' to mailto.
     Try
-      iPos = 1000
       Dim oMessage As Object = CreateObject("CDO.Message")
 
-      iPos = 1010
       Dim oConfiguration As Object = CreateObject("CDO.Configuration")
-      iPos = 1020
       Dim oFields As Object = oConfiguration.Fields
 
       ' Set our mail server
       With oMessage
-        iPos = 1030
         .Configuration = oConfiguration
 
         Dim strParm As String
 
         strParm = mstrAddrTo
-        iPos = 1040
         If Len(strParm) <> 0 Then
           .To = strParm
         End If
         strParm = mstrAddrCC
-        iPos = 1050
         If Len(strParm) <> 0 Then
           .CC = strParm
         End If
         strParm = mstrAddrBCC
-        iPos = 1060
         If Len(strParm) <> 0 Then
           .BCC = strParm
         End If
         strParm = mstrSubject
-        iPos = 1070
         If Len(strParm) <> 0 Then
           .Subject = strParm
         End If
         ' Replace vbCrLf with html breaks
         strParm = Replace(mstrBodyText, vbCrLf, "<br>")
-        iPos = 1080
         If Len(strParm) <> 0 Then
           .HTMLBody = strParm
         End If
 
-        iPos = 1090
         If mcolAttachments.Count <> 0 Then
           Dim iAttachment As Integer
 
-          iPos = 1100
           ' A VB Collection is 1-based, so the loop runs from 1 to Count.
           For iAttachment = 1 To mcolAttachments.Count
             strParm = mcolAttachments.Item(iAttachment).ToString
             If Len(strParm) <> 0 Then
               ' Attach if file exists
               If System.IO.File.Exists(strParm) Then
-                iPos = 1110
                 .AddAttachment(strParm)
               End If
             End If
           Next
         End If
-        iPos = 1120
         .Send()
       End With
       Return True

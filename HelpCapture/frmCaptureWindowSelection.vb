@@ -156,7 +156,7 @@ Friend Class frmCaptureWindowSelection
     Private Sub tmMouseTracking_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles tmMouseTracking.Tick
         Dim objAcc As AccessibleObject, rcAcc As System.Drawing.Rectangle
         Dim lngHwndWnd As IntPtr, ptMouse As System.Drawing.Point, rcWnd As System.Drawing.Rectangle
-        Dim bInTitleBar As Boolean
+        Dim bNearEdge As Boolean
         Dim booResult As Boolean, objWindow As Window = Nothing
         objAcc = Nothing
 
@@ -180,17 +180,17 @@ Friend Class frmCaptureWindowSelection
         mPt = ptMouse
         rcWnd = User32.GetWindowRectangle(lngHwndWnd)
         If Not rcWnd.Contains(ptMouse) Then
-            bInTitleBar = False
+            bNearEdge = False
         Else
-            ' A point within 5 pixels of any edge of the window counts as title bar. For example,
+            ' A point within 5 pixels of any edge of the window counts as near an edge. For example,
             ' Left 100 and cursor X 103 gives 3 < 5, so it does.
-            bInTitleBar = CBool(ptMouse.X - rcWnd.Left < 5 Or rcWnd.Right - ptMouse.X < 5 Or ptMouse.Y - rcWnd.Top < 5 Or rcWnd.Bottom - ptMouse.Y < 5)
+            bNearEdge = ptMouse.X - rcWnd.Left < 5 Or rcWnd.Right - ptMouse.X < 5 Or ptMouse.Y - rcWnd.Top < 5 Or rcWnd.Bottom - ptMouse.Y < 5
         End If
 
 
         objAcc = New AccessibleObject()
-        ' check title bar
-        If bInTitleBar Then
+        ' check window edge
+        If bNearEdge Then
             ' Near an edge, the object comes from the window handle with zero coordinates.
             ' Otherwise it comes from the screen point.
             booResult = objAcc.Initialize(Nothing, lngHwndWnd.ToInt32, 0, 0, True, False)
@@ -235,7 +235,7 @@ Friend Class frmCaptureWindowSelection
         End With
         DrawRectangle(rcAcc)
 
-        If bInTitleBar Then
+        If bNearEdge Then
             ' After an edge hit AccessibleObject returns Nothing, and CaptureAccessible must not
             ' run until a non-edge point is hovered.
             mobjAccessible = Nothing

@@ -29,8 +29,7 @@ Friend Class frmRectangleSelectionBorder
 
     Friend ReadOnly Property StartCapture() As Boolean
         Get
-            Dim returnStartCapture As Boolean = mStartCapture
-            Return returnStartCapture
+            Return mStartCapture
         End Get
 
     End Property
@@ -40,8 +39,7 @@ Friend Class frmRectangleSelectionBorder
     ''' </summary>
     Friend ReadOnly Property Rectangle() As Rectangle
         Get
-            Dim returnRectangle As Rectangle = picRectangle.Bounds
-            Return returnRectangle
+            Return picRectangle.Bounds
         End Get
     End Property
 
@@ -160,21 +158,21 @@ Friend Class frmRectangleSelectionBorder
 
     Private Sub picRectangle_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles picRectangle.Paint
 
-        Dim ConstructCaption As String
-        Dim formattedString As New StringFormat
+        Dim strCaption As String
+        Dim captionFormat As New StringFormat
 
 
-        formattedString.Alignment = StringAlignment.Center
+        captionFormat.Alignment = StringAlignment.Center
 
-        formattedString.LineAlignment = StringAlignment.Center
+        captionFormat.LineAlignment = StringAlignment.Center
 
         ' The current size is shown centered in the box, e.g. "200 x 150".
-        ConstructCaption = Me.picRectangle.Width.ToString & " x " & Me.picRectangle.Height.ToString
+        strCaption = Me.picRectangle.Width.ToString & " x " & Me.picRectangle.Height.ToString
 
-        e.Graphics.DrawString(ConstructCaption, _
+        e.Graphics.DrawString(strCaption, _
                             Me.Font, Brushes.Red, _
                             New RectangleF(0, 0, picRectangle.Width, picRectangle.Height), _
-                            formattedString)
+                            captionFormat)
 
     End Sub
 

@@ -168,8 +168,7 @@ Friend Class frmScreenCapture
         ' Cancel is a local copy. Setting it only decides whether UnregHotkeys runs;
         ' eventArgs.Cancel is left unchanged.
         Dim Cancel As Boolean = eventArgs.Cancel
-        Dim UnloadMode As CloseReason = eventArgs.CloseReason
-        Select Case UnloadMode
+        Select Case eventArgs.CloseReason
             Case CloseReason.UserClosing
                 Me.Visible = False
                 Cancel = True
@@ -231,15 +230,15 @@ Friend Class frmScreenCapture
         If strHotkey.Length = 0 Then
             Exit Sub
         End If
-        Dim aHotkeyKind As KeysConverter = New KeysConverter
+        Dim keysConverter As KeysConverter = New KeysConverter
         ' The last "+" piece is the key and the rest are modifiers. For example, "Ctrl+Shift+F10"
         ' gives key "F10" and modifiers "Ctrl+Shift".
         Dim strKeys As String() = strHotkey.Split(New String() {"+"}, StringSplitOptions.RemoveEmptyEntries)
-        hotkey = CType(aHotkeyKind.ConvertFromString(strKeys(strKeys.Length - 1)), Keys)
+        hotkey = CType(keysConverter.ConvertFromString(strKeys(strKeys.Length - 1)), Keys)
         ' A plain key has no modifiers, whatever the hotkey had before.
         hotkeyModifiers = Keys.None
         If strKeys.Length > 1 Then
-            Dim lo As CultureInfo = Thread.CurrentThread.CurrentUICulture
+            Dim previousUICulture As CultureInfo = Thread.CurrentThread.CurrentUICulture
             ' Modifier names are parsed with UI culture 1033 (English, United States), and the
             ' previous culture is restored afterwards; the key itself was parsed under the current
             ' culture.
@@ -257,8 +256,8 @@ Friend Class frmScreenCapture
             If strModifiers.ToLower = "strg" Or strModifiers.ToLower = "ctrl" Then
                 strModifiers = "Control"
             End If
-            hotkeyModifiers = CType(aHotkeyKind.ConvertFromString(strModifiers), Keys)
-            Thread.CurrentThread.CurrentUICulture = lo
+            hotkeyModifiers = CType(keysConverter.ConvertFromString(strModifiers), Keys)
+            Thread.CurrentThread.CurrentUICulture = previousUICulture
         End If
     End Sub
 
@@ -357,11 +356,11 @@ Friend Class frmScreenCapture
     End Sub
 
     Private Sub ShowMenu()
-        Dim ni As System.Type = GetType(System.Windows.Forms.NotifyIcon)
+        Dim notifyIconType As System.Type = GetType(System.Windows.Forms.NotifyIcon)
         Dim minfo As System.Reflection.MethodInfo
         ' Get MethodInfo for ShowContextMenu and invoke this method. Mono's NotifyIcon has none;
         ' it shows the menu on a right click by itself.
-        minfo = ni.GetMethod("ShowContextMenu", BindingFlags.Instance Or BindingFlags.NonPublic)
+        minfo = notifyIconType.GetMethod("ShowContextMenu", BindingFlags.Instance Or BindingFlags.NonPublic)
         If minfo IsNot Nothing Then minfo.Invoke(NotifyIcon1, Nothing)
     End Sub
 
@@ -465,7 +464,7 @@ Friend Class frmScreenCapture
                 System.IO.File.Copy(Path.Combine(AppSettings.AppPath, Path.GetFileName(FileName)), FileName)
             Catch ex As Exception
                 ReturnValue = False
-                MessageBox.Show("File """ & Path.Combine(AppSettings.AppPath, Path.GetFileName(FileName)) & """ is missing." & Chr(13) & Chr(10) & "Please reinstall Help Capture.", _
+                MessageBox.Show("File """ & Path.Combine(AppSettings.AppPath, Path.GetFileName(FileName)) & """ is missing." & vbCrLf & "Please reinstall Help Capture.", _
                                 AppSettings.AppProduct, _
                                 MessageBoxButtons.OK, _
                                 MessageBoxIcon.Exclamation)
