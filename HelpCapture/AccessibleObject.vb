@@ -1134,16 +1134,16 @@ CleanUp:
     ''' GetChildren.
     ''' </summary>
     Private Sub GetChildrenFromFrame()
-        Dim lpWindow As Window, lWindow As System.IntPtr
+        Dim frameWindow As Window, hWndFrame As System.IntPtr
 
-        oleacc.WindowFromAccessibleObject(Me.IAccessibleObject, lWindow)
-        If lWindow.ToInt32 > 0 Then
-            lpWindow = New Window(lWindow)
-            For Each dWindowInfo As Window In lpWindow.ChildWindows
+        oleacc.WindowFromAccessibleObject(Me.IAccessibleObject, hWndFrame)
+        If hWndFrame.ToInt32 > 0 Then
+            frameWindow = New Window(hWndFrame)
+            For Each childWindow As Window In frameWindow.ChildWindows
                 AccObject = New AccessibleObject
                 With AccObject
                     .Level = Level + 1
-                    .WindowHandle = dWindowInfo.Handle
+                    .WindowHandle = childWindow.Handle
                     .SourceRectangle = SourceRectangle
                     .Initialize(XMLWriter)
                 End With

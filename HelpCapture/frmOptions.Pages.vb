@@ -919,17 +919,17 @@ Partial Public Class frmOptions
         ' false.
         Dim sRegexPattern As String = "(?<={)@.*?(?=})"
         Dim sXslParamName As String
-        Dim strStrBuilder As New StringBuilder
+        Dim ifTestBuilder As New StringBuilder
         For Each objMatch As Match In Regex.Matches(ExtraString, sRegexPattern)
             sXslParamName = objMatch.ToString
-            If strStrBuilder.Length = 0 Then
-                strStrBuilder.Append("string(" & sXslParamName & ")")
+            If ifTestBuilder.Length = 0 Then
+                ifTestBuilder.Append("string(" & sXslParamName & ")")
             Else
-                strStrBuilder.Append(" and string(" & sXslParamName & ")")
+                ifTestBuilder.Append(" and string(" & sXslParamName & ")")
             End If
         Next
 
-        Return strStrBuilder.ToString
+        Return ifTestBuilder.ToString
     End Function
 #End Region
 
