@@ -1185,7 +1185,7 @@ CleanUp:
         Dim idxChild As Integer, varChild As Integer
         Dim iTotalChildren As Integer
         Dim bIsInvisible As Boolean, aoAccessibleObject As Object
-        Dim childCount As Integer
+        Dim descendantCount As Integer
 
         Try
             rc = oParent.accChildCount
@@ -1216,11 +1216,11 @@ CleanUp:
             If bIsInvisible = False Then
                 iTotalChildren += 1
                 Try
-                    childCount = GetChildrenCount(aoAccessibleObject)
+                    descendantCount = GetChildrenCount(aoAccessibleObject)
                 Catch ex As Exception
-                    childCount = 0
+                    descendantCount = 0
                 End Try
-                iTotalChildren += childCount
+                iTotalChildren += descendantCount
             End If
         Next
         GoTo ReturnCount
@@ -1247,11 +1247,11 @@ ReadAccessibleChildren:
                 If bIsInvisible = False Then
                     iTotalChildren += 1
                     Try
-                        childCount = GetChildrenCount(aoAccessibleObject)
+                        descendantCount = GetChildrenCount(aoAccessibleObject)
                     Catch ex As Exception
-                        childCount = 0
+                        descendantCount = 0
                     End Try
-                    iTotalChildren += childCount
+                    iTotalChildren += descendantCount
                 End If
             End If
         Next
